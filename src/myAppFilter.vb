@@ -1,0 +1,44 @@
+Option Explicit On
+Option Strict On
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic
+
+''' <summary>
+''' Application level message filter.
+''' </summary>
+''' <remarks></remarks>
+Public Class MyAppFilter
+    Implements IMessageFilter
+
+    ''' <summary>
+    ''' Raised once for every WM_MOUSEWHEEL the application receives, before the target control gets
+    ''' it.
+    ''' </summary>
+    Public Event Hello(ByVal Delta As Short, ByVal X As Integer, ByVal Y As Integer)
+
+    ' Mouse events.
+    Private Const WM_MOUSEWHEEL As Integer = &H20A
+
+    ''' <summary>
+    ''' This function will filter the messages. 
+    ''' For instance we will try to just handle the mouse wheel event.
+    ''' </summary>
+    ''' <param name="m"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Public Function PreFilterMessage(ByRef m As System.Windows.Forms.Message) As Boolean Implements System.Windows.Forms.IMessageFilter.PreFilterMessage
+        ' No Return is reached, so the function yields False and the message is still dispatched
+        ' normally.
+        If (m.Msg = MyAppFilter.WM_MOUSEWHEEL) Then
+            'Extract the data from the WParam and LParam values
+
+            Dim Delta As Short = CShort(m.WParam.ToInt32() >> 16)
+            ' Delta is the signed high word of WParam, negative when the wheel turns toward the
+            ' user. X is the low word and Y the high word of LParam.
+            Dim X As Integer = (m.LParam.ToInt32() And &HFFFF)
+            Dim Y As Integer = (m.LParam.ToInt32() >> 16)
+
+            RaiseEvent Hello(Delta, X, Y)
+        End If
+    End Function
+End Class
