@@ -10,7 +10,7 @@ Imports System.IO
 Public Class frmAaciiImport
     Dim Inited As Boolean = False
     Dim IQSep As String = ","
-    Dim RecordSep As String = ControlChars.LineFeed
+    Dim RecordSep As String = ControlChars.Lf
     Dim SkipLines As Boolean = False
     Dim SkippedLines As Integer = 0
     Dim ValuesperRecord As Integer = 2
