@@ -82,8 +82,8 @@ Public Class frmHeaderEdit
     Public Event ResampleData(ByVal NewRate As Single, ByVal SampleMode As Integer)
     Private Sub bttnResample_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bttnResample.Click
         If cmboSampleRate.SelectedIndex > -1 Then
-            ' CShort(True) is -1, so this is 1 when radioResampleSize is checked and 0 otherwise.
-            Dim SampleMode As Short = -CShort(radioResampleSize.Checked)
+            ' CShort(True) is -1, so this is 1 when radioResampleSmooth is checked and 0 otherwise.
+            Dim SampleMode As Short = -CShort(radioResampleSmooth.Checked)
             Dim nRate As Single
             If cmboSampleRate.SelectedIndex = 0 Then
                 nRate = 1.625

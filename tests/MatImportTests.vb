@@ -59,7 +59,7 @@ Public Class MatImportTests
         Assert.Equal("signal(1)", HeaderText(Saved, 16, 24))
         Assert.Equal(6250000, HeaderInt(Saved, 124))
         Assert.Equal(400, HeaderInt(Saved, 140))
-        Assert.Equal(272 + 400, New FileInfo(Saved).Length)
+        Assert.Equal(272L + 400, New FileInfo(Saved).Length)
         Assert.Contains("Saved", Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
         Main.Close()
     End Sub

@@ -1,0 +1,89 @@
+''' <summary>The header editor (Edit) on a selected local pattern.</summary>
+Public Class HeaderEditTests
+    Private ReadOnly Local As String = NewFolder()
+    Private ReadOnly Alpha As String = Path.Combine(Local, "Alpha.vsg")
+    Private ReadOnly Main As frmPatternManager
+
+    Public Sub New()
+        WriteVsg(Alpha, "AlphaPat", "First pattern", 1001)
+        Main = Start(Local)
+        SelectRows(Main.lvLocal, "Alpha")
+    End Sub
+
+    Private Sub Edit(ParamArray Answers() As Action(Of Form))
+        Answering(AddressOf Main.bttnEditHeader.PerformClick, Answers)
+    End Sub
+
+    <Fact>
+    Public Sub OkWritesTheEditedFieldsAndCancelLeavesTheFile()
+        Dim Before() As Byte = File.ReadAllBytes(Alpha)
+        Dim Shown As String = ""
+        Dim Change As Action(Of frmHeaderEdit) =
+            Sub(f)
+                Shown = String.Join("|", f.txtName.Text, f.txtDescription.Text, f.txtType.Text, f.txtRMSValue.Text, f.txtBandwidth.Text, f.txtMC1.Text, f.txtMC2.Text)
+                f.txtName.Text = "Renamed"
+                f.txtDescription.Text = "Edited description"
+                f.txtMC1.Text = "0.750"
+            End Sub
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        Change(f)
+                                        f.bttnCancel.PerformClick()
+                                    End Sub))
+        Assert.Equal("AlphaPat|First pattern|ANRSIG V1.00|6,000|6.250 MHz|0.000|0.000", Shown)
+        Assert.Equal(Before, File.ReadAllBytes(Alpha))
+
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        Change(f)
+                                        f.bttnOk.PerformClick()
+                                    End Sub))
+        Assert.Equal("Renamed", HeaderText(Alpha, 16, 24))
+        Assert.Equal("Edited description", HeaderText(Alpha, 40, 84))
+        Assert.Equal(0.75F, BitConverter.ToSingle(File.ReadAllBytes(Alpha), 144))
+        Assert.Equal(Before.Skip(272), File.ReadAllBytes(Alpha).Skip(272))
+        Assert.Equal("Alpha|4 KB|Edited description|6.250 MHz|6,000|12/15/2026|ANRSIG V1.00|Renamed", Rows(Main.lvLocal).Single())
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SmallerFileResamplesToTheSizeItsLabelAnnounces()
+        Dim Saved As String = Path.Combine(Local, "Smaller.vsg")
+        Dim Label As String = ""
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        f.cmboSampleRate.SelectedIndex = 0
+                                        f.radioResampleSize.Checked = True
+                                        Label = f.radioResampleSize.Text
+                                        f.bttnResample.PerformClick()
+                                        f.bttnCancel.PerformClick()
+                                    End Sub), Choose(Saved))
+        ' 1001 samples at 6.25 MHz make 260.26 at 1.625 MHz: 260 samples of 4 bytes in one pass.
+        Assert.Equal("Smaller file (1.0 KB)", Label)
+        Assert.Equal(1040L, New FileInfo(Saved).Length - 272)
+        Assert.Equal(1625000, HeaderInt(Saved, 124))
+        Assert.Contains("Smaller", Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CalculateRescalesToTheTypedRms()
+        Dim Shown As String = ""
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        f.txtNewRMS.Text = "many"
+                                        f.bttnCalcRMS.PerformClick()
+                                        f.bttnCancel.PerformClick()
+                                    End Sub), Ok)
+        Assert.Contains("Invalid entry for minimum RMS value.", Seen(1))
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        f.txtNewRMS.Text = "24,000"
+                                        f.bttnCalcRMS.PerformClick()
+                                        Shown = f.txtRMSValue.Text
+                                        f.bttnOk.PerformClick()
+                                    End Sub))
+        Dim Bytes() As Byte = File.ReadAllBytes(Alpha)
+        Dim Squares As Double = Enumerable.Range(0, 2002).Sum(Function(n) CDbl(BitConverter.ToInt16(Bytes, 272 + 2 * n)) ^ 2)
+        Dim Rms As Integer = CInt(Math.Sqrt(Squares / 2002))
+        Assert.InRange(Rms, 22800, 24000)
+        Assert.Equal(Rms.ToString("#,0"), Shown)
+        Assert.Equal(Rms, HeaderInt(Alpha, 128), 1)
+        Main.Close()
+    End Sub
+End Class
