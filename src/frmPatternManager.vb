@@ -728,7 +728,7 @@ Public Class frmPatternManager
         Dim HeaderText As String
         For i As Integer = 0 To lvLocal.Columns.Count - 1
             HeaderText = lvLocal.Columns(i).Text
-            HeaderText = HeaderText.Substring(HeaderText.IndexOf(" ") + 1)
+            If HeaderText.StartsWith("↑ ") Or HeaderText.StartsWith("↓ ") Then HeaderText = HeaderText.Substring(2)
 
             If e.Column = i Then
                 If Sorting = SortOrder.Ascending Then

@@ -14,7 +14,7 @@ Module UI
 
     ''' <summary>A .vsg file: the 272-byte header, then 16-bit I/Q pairs of two sine waves.</summary>
     Public Sub WriteVsg(ByVal FileName As String, ByVal Name As String, ByVal Description As String, ByVal Samples As Integer,
-                        Optional ByVal Bandwidth As Integer = 6250000, Optional ByVal PatDate As Integer = 12152026)
+                        Optional ByVal Bandwidth As Integer = 6250000, Optional ByVal PatDate As Integer = 12152026, Optional ByVal Rms As Integer = 6000)
         Dim Bytes(272 + 4 * Samples - 1) As Byte
         For n As Integer = 0 To 271
             Bytes(n) = 32
@@ -22,7 +22,7 @@ Module UI
         Text.Encoding.ASCII.GetBytes("ANRSIG V1.00").CopyTo(Bytes, 0)
         Text.Encoding.ASCII.GetBytes(Name).CopyTo(Bytes, 16)
         Text.Encoding.ASCII.GetBytes(Description).CopyTo(Bytes, 40)
-        Dim Fields() As Integer = {Bandwidth, 6000, 0, PatDate, 4 * Samples}
+        Dim Fields() As Integer = {Bandwidth, Rms, 0, PatDate, 4 * Samples}
         For n As Integer = 0 To Fields.Length - 1
             BitConverter.GetBytes(Fields(n)).CopyTo(Bytes, 124 + 4 * n)
         Next
@@ -41,11 +41,16 @@ Module UI
         Return Text.Encoding.ASCII.GetString(File.ReadAllBytes(FileName), Offset, Length).Trim()
     End Function
 
-    ''' <summary>The main window on a pattern folder, made and shown as the program starts it.</summary>
-    Public Function Start(ByVal PatternFolder As String) As frmPatternManager
-        Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp")
-            Key.SetValue("PatternFolder", PatternFolder)
-        End Using
+    ''' <summary>
+    ''' The main window made and shown as the program starts it, on the given pattern folder, or on
+    ''' the one kept from the last start.
+    ''' </summary>
+    Public Function Start(Optional ByVal PatternFolder As String = Nothing) As frmPatternManager
+        If PatternFolder IsNot Nothing Then
+            Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp")
+                Key.SetValue("PatternFolder", PatternFolder)
+            End Using
+        End If
         Dim Main As New frmPatternManager()
         Main.Show()
         Application.DoEvents()
@@ -55,6 +60,12 @@ Module UI
     Public Function Rows(ByVal List As ListView) As String()
         Return List.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()
     End Function
+
+    ''' <summary>Calls a control's protected On... method, as its window does on a click or a key.</summary>
+    Public Sub Raise(ByVal Target As Control, ByVal Name As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Target, {Args})
+        Application.DoEvents()
+    End Sub
 
     Public Sub SelectRows(ByVal List As ListView, ParamArray Names() As String)
         List.SelectedItems.Clear()
