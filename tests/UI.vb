@@ -103,6 +103,8 @@ Module UI
             Work()
         Finally
             Ticker.Dispose()
+            ' Disposed here, not left to a finalizer that may run after Mono's GDI+ has shut down.
+            Handled.ForEach(Sub(f) f.Dispose())
         End Try
         Assert.Empty(Pending)
     End Sub
