@@ -86,4 +86,50 @@ Public Class LocalTests
         Assert.Equal("BCA", Order(2))
         Main.Close()
     End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesPatternsAfterTheQuestionAndCancelKeepsThem()
+        Open("Alpha", "Beta", "Gamma")
+        SelectRows(Main.lvLocal, "Alpha")
+        Answering(AddressOf Main.bttnDelete.PerformClick, Ok)
+        Assert.Contains("Delete file: " & Local & "\Alpha.vsg", Seen.Single())
+        SelectRows(Main.lvLocal, "Beta", "Gamma")
+        Answering(AddressOf Main.bttnDelete.PerformClick, Cancel)
+        Assert.Equal(2, Directory.GetFiles(Local, "*.vsg").Length)
+        SelectRows(Main.lvLocal, "Beta", "Gamma")
+        Answering(AddressOf Main.bttnDelete.PerformClick, Ok)
+        Assert.Contains("Delete all selected files?", Seen.Single())
+        Assert.Empty(Directory.GetFiles(Local, "*.vsg"))
+        Assert.Empty(Main.lvLocal.Items)
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub F5ReloadsTheList()
+        Open("Alpha")
+        SelectRows(Main.lvLocal, "Alpha")
+        WriteVsg(Path.Combine(Local, "Beta.vsg"), "BetaPat", "Added later", 100, PatDate:=123456)
+        Raise(Main.lvLocal, "OnKeyDown", New KeyEventArgs(Keys.F5))
+        Assert.Contains("Beta|0 KB|Added later|6.250 MHz|6,000|123456|ANRSIG V1.00|BetaPat", Rows(Main.lvLocal))
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TypedAddressesAreMadeIntoFourNumbers()
+        Open()
+        For Each Typed As String() In {({"300.1.2", "44.1.2.0"}), ({"a.b", "0.0.0.0"})}
+            Main.txtIPAddress.Focus()
+            Main.txtIPAddress.Text = Typed(0)
+            Main.lvLocal.Focus()
+            Application.DoEvents()
+            Assert.Equal(Typed(1), Main.txtIPAddress.Text)
+        Next
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SizesAndLengthsFollowTheirRules()
+        Assert.Equal({"999", "1.5 KB", "1.9 MB"}, {999, 1500, 2000000}.Select(AddressOf modCYRIREX.FileSizeToSTring))
+        Assert.Equal({12, 8}, {modCYRIREX.MakeMultipleOf(4, 10), modCYRIREX.MakeMultipleOf(4, 8)})
+    End Sub
 End Class
