@@ -29,10 +29,7 @@ Public Class AsciiImportTests
         Assert.Equal("2 Import Preview:  20 I/Q values found.", Preview)
         Assert.Contains("You must enter a valid value for the import file sample rate.", Seen(2))
         Assert.Equal("Resampled from : pairs", HeaderText(Saved, 40, 84))
-        Assert.Equal(6250000, HeaderInt(Saved, 124))
-        Assert.Equal(80, HeaderInt(Saved, 140))
-        Assert.Equal(272L + 80, New FileInfo(Saved).Length)
-        Assert.Contains("Saved", Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
+        AssertSaved(Main, Saved, 6250000, 80)
         Main.Close()
     End Sub
 

@@ -57,9 +57,7 @@ Public Class HeaderEditTests
                                     End Sub), Choose(Saved))
         ' 1001 samples at 6.25 MHz make 260.26 at 1.625 MHz: 260 samples of 4 bytes in one pass.
         Assert.Equal("Smaller file (1.0 KB)", Label)
-        Assert.Equal(1040L, New FileInfo(Saved).Length - 272)
-        Assert.Equal(1625000, HeaderInt(Saved, 124))
-        Assert.Contains("Smaller", Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
+        AssertSaved(Main, Saved, 1625000, 1040)
         Main.Close()
     End Sub
 

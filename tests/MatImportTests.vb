@@ -57,10 +57,7 @@ Public Class MatImportTests
         Assert.Contains("Dimensions:" & vbTab & "200 × 1", Seen(1))
         Assert.Contains("Data type:" & vbTab & "64-bit Float", Seen(1))
         Assert.Equal("signal(1)", HeaderText(Saved, 16, 24))
-        Assert.Equal(6250000, HeaderInt(Saved, 124))
-        Assert.Equal(400, HeaderInt(Saved, 140))
-        Assert.Equal(272L + 400, New FileInfo(Saved).Length)
-        Assert.Contains("Saved", Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
+        AssertSaved(Main, Saved, 6250000, 400)
         Main.Close()
     End Sub
 

@@ -57,6 +57,14 @@ Module UI
         Return Main
     End Function
 
+    ''' <summary>A pattern that a job saved: its sample rate, its sample bytes, and its row.</summary>
+    Public Sub AssertSaved(ByVal Main As frmPatternManager, ByVal Saved As String, ByVal Bandwidth As Integer, ByVal DataBytes As Integer)
+        Assert.Equal(Bandwidth, HeaderInt(Saved, 124))
+        Assert.Equal(DataBytes, HeaderInt(Saved, 140))
+        Assert.Equal(272L + DataBytes, New FileInfo(Saved).Length)
+        Assert.Contains(Path.GetFileNameWithoutExtension(Saved), Rows(Main.lvLocal).Select(Function(r) r.Split("|"c)(0)))
+    End Sub
+
     Public Function Rows(ByVal List As ListView) As String()
         Return List.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()
     End Function
