@@ -11,7 +11,6 @@ Namespace ConnectionDLL
         Private Linked As Boolean = False
         Private LinkName As String = ""
         Private CurrentDirectory As String = "/"
-        Private TimeOut As Integer = 0
 
         Private Shared Function UnitFolder() As String
             Dim Folder As String = Environment.GetEnvironmentVariable("PATMANAGER_UNIT")
@@ -19,10 +18,14 @@ Namespace ConnectionDLL
             Return Folder
         End Function
 
-        ' Local path of an instrument path, absolute or relative to the current folder.
+        ' An instrument path made absolute: as it is, or relative to the current folder.
+        Private Function Absolute(ByVal UnitPath As String) As String
+            If UnitPath.StartsWith("/") Then Return UnitPath
+            Return CurrentDirectory.TrimEnd("/"c) & "/" & UnitPath
+        End Function
+
         Private Function LocalPath(ByVal UnitPath As String) As String
-            If Not UnitPath.StartsWith("/") Then UnitPath = CurrentDirectory.TrimEnd("/"c) & "/" & UnitPath
-            Return Path.Combine(UnitFolder(), UnitPath.TrimStart("/"c))
+            Return Path.Combine(UnitFolder(), Absolute(UnitPath).TrimStart("/"c))
         End Function
 
         Private Function Answer() As Integer
@@ -62,8 +65,8 @@ Namespace ConnectionDLL
             Return Answer()
         End Function
 
+        ' The folder answers at once, so no time-out applies.
         Public Sub SetConnectionTimeOut(ByVal iSeconds As Integer)
-            TimeOut = iSeconds
         End Sub
 
         Public Function FileExists(ByVal Filename As String) As Boolean
@@ -74,8 +77,7 @@ Namespace ConnectionDLL
 
         Public Function ChangeDirectory(ByVal NewDirectory As String) As Integer
             If Not Linked OrElse Not Directory.Exists(LocalPath(NewDirectory)) Then Return -1
-            If Not NewDirectory.StartsWith("/") Then NewDirectory = CurrentDirectory.TrimEnd("/"c) & "/" & NewDirectory
-            CurrentDirectory = NewDirectory
+            CurrentDirectory = Absolute(NewDirectory)
             Return 0
         End Function
 
