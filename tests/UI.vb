@@ -119,7 +119,6 @@ Module UI
 
     Public ReadOnly Ok As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
     Public ReadOnly Cancel As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Cancel
-    Public ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
     Public ReadOnly No As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.No
 
     ''' <summary>Answers an open or save file dialog with a path, as typed into its name box.</summary>
@@ -131,7 +130,7 @@ Module UI
                End Sub
     End Function
 
-    ''' <summary>Fills a dialog of the program and clicks its OK button.</summary>
+    ''' <summary>An answer that works on a dialog of the program as its own type.</summary>
     Public Function Fill(Of T As Form)(ByVal Work As Action(Of T)) As Action(Of Form)
         Return Sub(f) Work(DirectCast(f, T))
     End Function
