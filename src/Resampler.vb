@@ -568,13 +568,14 @@ Friend Class Resampler
     ''' <param name="ImpD"> Impulse response deltas</param>
     ''' <param name="Nwing">Length (One-sided!) Of Imp[]</param>
     ''' <param name="Interp">Interpolate coefficients with deltas?</param>
-    ''' <param name="Xp">Current sample</param>
+    ''' <param name="X">Input samples</param>
+    ''' <param name="Xp">Index of the current sample in X</param>
     ''' <param name="Ph">Phase</param>
     ''' <param name="Inc">Increment (In IMP[] Samples Per Output Sample, +1 or -1)</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function lrsFilterUp(ByRef Imp() As Single, ByRef ImpD() As Single, ByVal Nwing As Integer,
-                     ByVal Interp As Boolean, ByRef Xp As Single, ByVal Ph As Double,
+                     ByVal Interp As Boolean, ByRef X() As Single, ByVal Xp As Integer, ByVal Ph As Double,
                      ByVal Inc As Integer) As Single
         ' Locals 
         Dim a As Single
@@ -584,7 +585,6 @@ Friend Class Resampler
         Dim End_Renamed As Integer
         Dim T As Double
 
-        Hp = CInt(Int(Ph))
         End_Renamed = Nwing - 1
         T = 0
         Ho = 0
@@ -593,6 +593,7 @@ Friend Class Resampler
         ' Ph -> which filter to use, FRAC(Ph) -> how far 
         '          (in sample) to interpolate */
         Ph *= 128
+        Hp = CInt(Int(Ph))
 
         '* Calculate the closest filter from Ph. */
         '* Calculate how far we need to interpolate. */
@@ -625,7 +626,7 @@ Friend Class Resampler
                 a = CSng(a + ImpD(Ho) * T)
                 Ho += Npc
                 '* coefficient is multiplied by the input value */
-                a *= Xp
+                a *= X(Xp)
                 v += a
                 Hp += Npc
                 Xp = Xp + Inc
@@ -633,7 +634,7 @@ Friend Class Resampler
         Else
             While (Hp < End_Renamed)
                 a = Imp(Hp)
-                a *= Xp
+                a *= X(Xp)
                 v += a
                 Hp += Npc
                 Xp = Xp + Inc
@@ -651,13 +652,14 @@ Friend Class Resampler
     ''' <param name="ImpD">Impulse response deltas</param>
     ''' <param name="Nwing">Length (One-sided!) Of Imp[]</param>
     ''' <param name="Interp">Use interpolation between Imp[] Values (PH &amp; Phinc form)?</param>
-    ''' <param name="Xp">Dereference to Current sample </param>
+    ''' <param name="X">Input samples</param>
+    ''' <param name="Xp">Index of the current sample in X</param>
     ''' <param name="Ph">Phase</param>
     ''' <param name="Inc">Increment (in Imp[] samples per output sample, +1 or -1)</param>
     ''' <param name="dhb">If interpolating, Dhb Is Delta Ph * B (Filter Offset Between Imp[] Entries</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function lrsFilterUD(ByRef Imp() As Single, ByRef ImpD() As Single, ByVal Nwing As Integer, ByVal Interp As Boolean, ByRef Xp As Single, ByVal Ph As Double, ByVal Inc As Integer, ByVal dhb As Double) As Single
+    Public Function lrsFilterUD(ByRef Imp() As Single, ByRef ImpD() As Single, ByVal Nwing As Integer, ByVal Interp As Boolean, ByRef X() As Single, ByVal Xp As Integer, ByVal Ph As Double, ByVal Inc As Integer, ByVal dhb As Double) As Single
         ' Locals 
         Dim a As Single
         Dim T As Single
@@ -691,7 +693,7 @@ Friend Class Resampler
                 ' T scales the slope between Imp(Ho) and Imp(Ho + 1).
                 T = CSng(Hp - Math.Floor(Hp))
                 a += ImpD(Ho) * T
-                a *= Xp
+                a *= X(Xp)
                 v += a
                 Hp += dhb
                 Xp = Xp + Inc
@@ -702,7 +704,7 @@ Friend Class Resampler
             Temp = CInt(Int(Hp))
             While (Temp < End_Renamed)
                 a = Imp(Temp)
-                a *= Xp
+                a *= X(Xp)
                 v += a
                 Hp += dhb
                 Xp = Xp + Inc
@@ -735,13 +737,13 @@ Friend Class Resampler
                              ByVal Nwing As Integer, ByVal LpScl As Single,
                              ByRef Imp() As Single, ByRef ImpD() As Single,
                              ByVal Interp As Boolean) As Integer
-        Dim Xp As Single
+        Dim Xp As Integer
         Dim Ycount As Integer
         Dim dt As Double
         Dim Time As Double
         Dim endTime As Double
         Dim v As Single = 0
-        Dim XpNext As Single
+        Dim XpNext As Integer
         Dim Ph As Double
 
         Time = TimePtr
@@ -756,15 +758,15 @@ Friend Class Resampler
             '* Get the "time" offset from last input sample to the output sample */
             '* time step.*/
             Ph = Time - Math.Floor(Time)
-            '* Get the input value at the current time */
-            Xp = X(CInt(Int(Time)))
+            '* Get the index of the input sample at the current time */
+            Xp = CInt(Int(Time))
 
             '* Filter 1 steps before the sample of interest.*/
-            v = lrsFilterUp(Imp, ImpD, Nwing, Interp, Xp, Ph, -1)    ' Split  filter at Xp-To-output Ph */
+            v = lrsFilterUp(Imp, ImpD, Nwing, Interp, X, Xp, Ph, -1)    ' Split  filter at Xp-To-output Ph */
             '* Filter 1 steps after the sample of interest */
             XpNext = Xp + 1
             ' The right wing is measured from the following input sample, at distance 1 - Ph.
-            v += lrsFilterUp(Imp, ImpD, Nwing, Interp, XpNext, (1 - Ph), 1)
+            v += lrsFilterUp(Imp, ImpD, Nwing, Interp, X, XpNext, (1 - Ph), 1)
             v *= LpScl
             Y(Ycount) = v
 
@@ -799,9 +801,9 @@ Friend Class Resampler
                    ByVal Nwing As Integer, ByVal LpScl As Single,
                    ByRef Imp() As Single, ByRef ImpD() As Single,
                    ByVal Interp As Boolean) As Integer
-        Dim Xp As Single
+        Dim Xp As Integer
         Dim v As Single
-        Dim XpNext As Single
+        Dim XpNext As Integer
         Dim Time As Double
         ' Current time/pos in input sample */
         Dim Ycount As Integer
@@ -823,14 +825,14 @@ Friend Class Resampler
         While ((Time) < endTime)
             '* Get the "time" offset from last input sample to the output sample */
             Ph = Time - Math.Floor(Time)
-            '* Get the input value at the current time */
-            Xp = X(CInt(Int(Time)))
+            '* Get the index of the input sample at the current time */
+            Xp = CInt(Int(Time))
 
-            v = lrsFilterUD(Imp, ImpD, Nwing, Interp, Xp, Ph, -1, dhb)
+            v = lrsFilterUD(Imp, ImpD, Nwing, Interp, X, Xp, Ph, -1, dhb)
             '* Now take the weighted mean of both points that approximate the input*
             '* time*/
             XpNext = Xp + 1
-            v = v + lrsFilterUD(Imp, ImpD, Nwing, Interp, XpNext, (1 - Ph), 1, dhb)
+            v = v + lrsFilterUD(Imp, ImpD, Nwing, Interp, X, XpNext, (1 - Ph), 1, dhb)
 
             v *= LpScl
 

@@ -44,6 +44,25 @@ Public Class HeaderEditTests
         Main.Close()
     End Sub
 
+    ''' <summary>
+    ''' The saved I and Q, away from the ends, follow WriteVsg's sine waves at the new rate: what
+    ''' a least-squares fit of each wave leaves is under 1 % of it.
+    ''' </summary>
+    Private Shared Sub AssertFollowsTheSignal(ByVal Saved As String, ByVal Ratio As Double)
+        Dim Bytes() As Byte = File.ReadAllBytes(Saved)
+        Dim Count As Integer = (Bytes.Length - 272) \ 4
+        Dim Middle = Enumerable.Range(Count \ 10, Count * 8 \ 10)
+        Dim Fits = Sub(Offset As Integer, Wave As Func(Of Double, Double))
+                       Dim Got() As Double = Middle.Select(Function(m) CDbl(BitConverter.ToInt16(Bytes, 272 + 4 * m + Offset))).ToArray()
+                       Dim Ideal() As Double = Middle.Select(Function(m) Wave(m / Ratio)).ToArray()
+                       Dim Gain As Double = Got.Zip(Ideal, Function(g, i) g * i).Sum() / Ideal.Sum(Function(i) i * i)
+                       Dim Left As Double = Got.Zip(Ideal, Function(g, i) (g - Gain * i) ^ 2).Sum() / Ideal.Sum(Function(i) (Gain * i) ^ 2)
+                       Assert.InRange(Math.Sqrt(Left), 0, 0.01)
+                   End Sub
+        Fits(0, Function(t) Math.Cos(t / 7))
+        Fits(2, Function(t) Math.Sin(t / 5))
+    End Sub
+
     <Fact>
     Public Sub SmallerFileResamplesToTheSizeItsLabelAnnounces()
         Dim Saved As String = Path.Combine(Local, "Smaller.vsg")
@@ -58,6 +77,21 @@ Public Class HeaderEditTests
         ' 1001 samples at 6.25 MHz make 260.26 at 1.625 MHz: 260 samples of 4 bytes in one pass.
         Assert.Equal("Smaller file (1.0 KB)", Label)
         AssertSaved(Main, Saved, 1625000, 1040)
+        AssertFollowsTheSignal(Saved, 0.26)
+        Main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SmootherTransitionResamplesUpToTheChosenRate()
+        Dim Saved As String = Path.Combine(Local, "Faster.vsg")
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        f.cmboSampleRate.SelectedIndex = 2
+                                        f.radioResampleSmooth.Checked = True
+                                        f.bttnResample.PerformClick()
+                                        f.bttnCancel.PerformClick()
+                                    End Sub), Choose(Saved))
+        AssertSaved(Main, Saved, 12500000, 8016)
+        AssertFollowsTheSignal(Saved, 2)
         Main.Close()
     End Sub
 
