@@ -5,8 +5,7 @@
 ''' </summary>
 Public Class ConnectionManager
     ''' <summary>
-    ''' If a forwarded call throws, this stays True and every later call returns its default until
-    ''' ClearBusyFlag runs.
+    ''' Cleared when each forwarded call ends, also when it throws.
     ''' </summary>
     Private Shadows InConnectionManager As Boolean
 
@@ -20,8 +19,11 @@ Public Class ConnectionManager
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        ChangeDirectory = modCYRIREX.SHConnection.ChangeDirectory(NewDirectory)
-        InConnectionManager = False
+        Try
+            ChangeDirectory = modCYRIREX.SHConnection.ChangeDirectory(NewDirectory)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function CheckConnStatus() As Integer
@@ -29,53 +31,74 @@ Public Class ConnectionManager
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        CheckConnStatus = modCYRIREX.SHConnection.CheckConnStatus()
-        InConnectionManager = False
+        Try
+            CheckConnStatus = modCYRIREX.SHConnection.CheckConnStatus()
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Function ConnectTo(ByVal IPAddress As String, ByVal iType As Integer) As Integer
         ' A busy return of 0 also passes the success check in Connect2Device.
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        ConnectTo = modCYRIREX.SHConnection.ConnectTo(IPAddress, iType)
-        InConnectionManager = False
+        Try
+            ConnectTo = modCYRIREX.SHConnection.ConnectTo(IPAddress, iType)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Sub Disconnect()
         If InConnectionManager Then Exit Sub
 
         InConnectionManager = True
-        modCYRIREX.SHConnection.Disconnect()
-        InConnectionManager = False
+        Try
+            modCYRIREX.SHConnection.Disconnect()
+        Finally
+            InConnectionManager = False
+        End Try
     End Sub
     Public Function FileExists(ByVal Filename As String) As Boolean
         If InConnectionManager Then Return False
 
         InConnectionManager = True
-        FileExists = modCYRIREX.SHConnection.FileExists(Filename)
-        InConnectionManager = False
+        Try
+            FileExists = modCYRIREX.SHConnection.FileExists(Filename)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Function GetAppMode() As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        GetAppMode = modCYRIREX.SHConnection.GetAppMode()
-        InConnectionManager = False
+        Try
+            GetAppMode = modCYRIREX.SHConnection.GetAppMode()
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Function GetCommandResponse(ByVal Command As Integer, ByVal Param As Integer) As Long
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        GetCommandResponse = modCYRIREX.SHConnection.GetCommandResponse(Command, Param)
-        InConnectionManager = False
+        Try
+            GetCommandResponse = modCYRIREX.SHConnection.GetCommandResponse(Command, Param)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function GetConnectedString() As String
         If InConnectionManager Then Return ""
 
         InConnectionManager = True
-        GetConnectedString = modCYRIREX.SHConnection.GetConnectedString
-        InConnectionManager = False
+        Try
+            GetConnectedString = modCYRIREX.SHConnection.GetConnectedString
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function GetConnectionStatus() As Boolean
@@ -83,26 +106,35 @@ Public Class ConnectionManager
         If InConnectionManager Then Return True
 
         InConnectionManager = True
-        GetConnectionStatus = modCYRIREX.SHConnection.GetConnectionStatus
-        InConnectionManager = False
+        Try
+            GetConnectionStatus = modCYRIREX.SHConnection.GetConnectionStatus
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function GetDirectoryTree() As String
         If InConnectionManager Then Return ""
 
         InConnectionManager = True
-        GetDirectoryTree = ""
-        GetDirectoryTree = modCYRIREX.SHConnection.GetDirectoryTree
-        InConnectionManager = False
+        Try
+            GetDirectoryTree = ""
+            GetDirectoryTree = modCYRIREX.SHConnection.GetDirectoryTree
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function GetDirectory() As String
         If InConnectionManager Then Return ""
 
         InConnectionManager = True
-        GetDirectory = ""
-        GetDirectory = modCYRIREX.SHConnection.GetDirectoryTree
-        InConnectionManager = False
+        Try
+            GetDirectory = ""
+            GetDirectory = modCYRIREX.SHConnection.GetDirectory
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function GetFile(ByRef LocalFilename As String, ByVal RemoteFilename As String, Optional ByVal fileNum As Integer = 0) As Integer
@@ -110,78 +142,108 @@ Public Class ConnectionManager
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        GetFile = modCYRIREX.SHConnection.GetFile(LocalFilename, RemoteFilename)
-        InConnectionManager = False
+        Try
+            GetFile = modCYRIREX.SHConnection.GetFile(LocalFilename, RemoteFilename)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function MakeDirectory(ByVal sDirectory As String) As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        MakeDirectory = modCYRIREX.SHConnection.MakeDirectory(sDirectory)
-        InConnectionManager = False
+        Try
+            MakeDirectory = modCYRIREX.SHConnection.MakeDirectory(sDirectory)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Sub RemoveFile(ByVal Filename As String)
         If InConnectionManager Then Exit Sub
 
         InConnectionManager = True
-        modCYRIREX.SHConnection.RemoveFile(Filename)
-        InConnectionManager = False
+        Try
+            modCYRIREX.SHConnection.RemoveFile(Filename)
+        Finally
+            InConnectionManager = False
+        End Try
     End Sub
 
     Public Sub RemoveFolder(ByVal FolderName As String)
         If InConnectionManager Then Return
 
         InConnectionManager = True
-        modCYRIREX.SHConnection.RemoveFolder(FolderName)
-        InConnectionManager = False
+        Try
+            modCYRIREX.SHConnection.RemoveFolder(FolderName)
+        Finally
+            InConnectionManager = False
+        End Try
     End Sub
 
     Public Function SaveCurrentMeasurement(ByVal Filename As String) As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        SaveCurrentMeasurement = modCYRIREX.SHConnection.SaveCurrentMeasurement(Filename)
-        InConnectionManager = False
+        Try
+            SaveCurrentMeasurement = modCYRIREX.SHConnection.SaveCurrentMeasurement(Filename)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function SelectInterface(ByVal iType As Integer) As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        SelectInterface = modCYRIREX.SHConnection.SelectInterface(iType)
-        InConnectionManager = False
+        Try
+            SelectInterface = modCYRIREX.SHConnection.SelectInterface(iType)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Function SendFile(ByVal LocalFilename As String, ByVal RemoteFilename As String) As Integer
 
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        SendFile = modCYRIREX.SHConnection.SendFile(LocalFilename, RemoteFilename)
-        InConnectionManager = False
+        Try
+            SendFile = modCYRIREX.SHConnection.SendFile(LocalFilename, RemoteFilename)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     Public Function SendKey2Unit(ByVal vKey As Integer) As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        SendKey2Unit = modCYRIREX.SHConnection.SendKey2Unit(vKey)
-        InConnectionManager = False
+        Try
+            SendKey2Unit = modCYRIREX.SHConnection.SendKey2Unit(vKey)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
     Public Sub SetConnectionTimeOut(ByVal iSeconds As Integer)
         If InConnectionManager Then Exit Sub
 
         InConnectionManager = True
-        modCYRIREX.SHConnection.SetConnectionTimeOut(iSeconds)
-        InConnectionManager = False
+        Try
+            modCYRIREX.SHConnection.SetConnectionTimeOut(iSeconds)
+        Finally
+            InConnectionManager = False
+        End Try
     End Sub
 
     Public Function VarLenCommand(ByVal Cmd As Integer, ByVal Data2Send As String, ByVal iLength As Integer) As Integer
         If InConnectionManager Then Return 0
 
         InConnectionManager = True
-        VarLenCommand = modCYRIREX.SHConnection.VarLenCommand(Cmd, Data2Send, iLength)
-        InConnectionManager = False
+        Try
+            VarLenCommand = modCYRIREX.SHConnection.VarLenCommand(Cmd, Data2Send, iLength)
+        Finally
+            InConnectionManager = False
+        End Try
     End Function
 
     ''' <summary>

@@ -82,12 +82,23 @@ Namespace ConnectionDLL
         End Function
 
         ' The current folder, a line a file: name, extension, kind, size in bytes, date.
+        Public Function GetDirectory() As String
+            Return Listing(SearchOption.TopDirectoryOnly)
+        End Function
+
+        ' The same for every file below the current folder, each named by its path from there.
         Public Function GetDirectoryTree() As String
+            Return Listing(SearchOption.AllDirectories)
+        End Function
+
+        Private Function Listing(ByVal Depth As SearchOption) As String
             If Not Linked Then Return ""
+            Dim Folder As String = LocalPath(CurrentDirectory)
             Dim Lines As New List(Of String)
-            For Each Item As String In Directory.GetFiles(LocalPath(CurrentDirectory))
+            For Each Item As String In Directory.GetFiles(Folder, "*", Depth)
                 Dim Info As New FileInfo(Item)
-                Lines.Add(Path.GetFileNameWithoutExtension(Item) & " " & Info.Extension.TrimStart("."c) & " f " &
+                Dim Name As String = Path.ChangeExtension(Item.Substring(Folder.Length).TrimStart(Path.DirectorySeparatorChar), Nothing)
+                Lines.Add(Name.Replace(Path.DirectorySeparatorChar, "/"c) & " " & Info.Extension.TrimStart("."c) & " f " &
                           Info.Length.ToString() & " " & Info.LastWriteTime.ToString("yyyyMMdd"))
             Next
             Return String.Join(vbLf, Lines.ToArray())

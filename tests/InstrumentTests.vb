@@ -27,6 +27,9 @@ Public Class InstrumentTests
     Public Sub RefreshListsActiveAndStoredPatternsAtTheTypedAddress()
         Directory.CreateDirectory(Path.Combine(Unit, "bd0/usr"))
         WriteVsg(Path.Combine(Unit, "bd0/usr/Delta.vsg"), "DeltaPat", "On the stick", 2000)
+        ' Only each memory's own folder is listed, not the folders below it.
+        Directory.CreateDirectory(Path.Combine(Unit, "bd0/usr/old"))
+        WriteVsg(Path.Combine(Unit, "bd0/usr/old/Epsilon.vsg"), "EpsilonPat", "Put away", 100)
         Main.radioEthernet.Checked = True
         Main.txtIPAddress.Focus()
         Main.txtIPAddress.Text = "127.0.0.001"
