@@ -32,11 +32,11 @@ Public Class MyAppFilter
         If (m.Msg = MyAppFilter.WM_MOUSEWHEEL) Then
             'Extract the data from the WParam and LParam values
 
-            Dim Delta As Short = CShort(m.WParam.ToInt32() >> 16)
-            ' Delta is the signed high word of WParam, negative when the wheel turns toward the
-            ' user. X is the low word and Y the high word of LParam.
-            Dim X As Integer = (m.LParam.ToInt32() And &HFFFF)
-            Dim Y As Integer = (m.LParam.ToInt32() >> 16)
+            Dim Delta As Short = CShort(m.WParam.ToInt64() << 32 >> 48)
+            ' Delta is the signed high word of WParam's low 32 bits, negative when the wheel turns
+            ' toward the user. X is the signed low word and Y the signed high word of LParam.
+            Dim X As Integer = CInt(m.LParam.ToInt64() << 48 >> 48)
+            Dim Y As Integer = CInt(m.LParam.ToInt64() << 32 >> 48)
 
             RaiseEvent Hello(Delta, X, Y)
         End If

@@ -55,12 +55,19 @@ Public Class LocalTests
 
         ' A wheel turn of one notch away from the user, over the graph and then beside it.
         Dim Filter As IMessageFilter = DirectCast(GetType(frmPatternManager).GetField("_MyFilter", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Main), IMessageFilter)
-        Dim Wheel As Func(Of Point, Message) = Function(p) Message.Create(Main.Handle, &H20A, New IntPtr(120 << 16), New IntPtr(p.Y << 16 Or p.X))
+        ' Each parameter holds two 16-bit words in 32 bits, not sign-extended, as 64-bit Windows passes them.
+        Dim Words As Func(Of Integer, Integer, IntPtr) = Function(High, Low) New IntPtr(((CLng(High) And &HFFFF) << 16) Or (Low And &HFFFF))
+        Dim Wheel As Func(Of Integer, Point, Message) = Function(Delta, p) Message.Create(Main.Handle, &H20A, Words(Delta, 0), Words(p.Y, p.X))
         Main.scrlZoom.Value = 50
-        Filter.PreFilterMessage(Wheel(Main.pnlGraph.PointToScreen(New Point(100, 100))))
+        Filter.PreFilterMessage(Wheel(120, Main.pnlGraph.PointToScreen(New Point(100, 100))))
         Assert.Equal(49, Main.scrlZoom.Value)
-        Filter.PreFilterMessage(Wheel(Main.lvLocal.PointToScreen(New Point(10, 10))))
+        Filter.PreFilterMessage(Wheel(120, Main.lvLocal.PointToScreen(New Point(10, 10))))
         Assert.Equal(49, Main.scrlZoom.Value)
+        ' A notch toward the user, over the graph on a screen left of and above the main one.
+        Main.Location = New Point(-Main.Width, -Main.Height)
+        Application.DoEvents()
+        Filter.PreFilterMessage(Wheel(-120, Main.pnlGraph.PointToScreen(New Point(100, 100))))
+        Assert.Equal(50, Main.scrlZoom.Value)
         Main.Close()
     End Sub
 
