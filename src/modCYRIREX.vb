@@ -295,8 +295,8 @@ Public Module modCYRIREX
             Return (FocusBox.Text.IndexOf(CultureDot) > -1) And Not (FocusBox.SelectedText.Length = FocusBox.Text.Length)
         ElseIf k = "-" Or k = "+" Then
             Dim x As Single
-            x = -Val(FocusBox.Text)
-            FocusBox.Text = x.ToString
+            Single.TryParse(FocusBox.Text, x)
+            FocusBox.Text = (-x).ToString
             Return True
         Else
             Return Not (IsNumeric(k) Or k = Chr(8))
