@@ -293,8 +293,18 @@ Public Class frmPatternManager
         matfile.Read(src, 0, 4)
         Dim MatLen As Integer = System.BitConverter.ToInt32(src, 0)
 
-        Dim infl As Stream = Inflate(matfile, MatLen)
-        matfile.Close()
+        ' Only a compressed element (miCOMPRESSED) holds the variable as it is read below.
+        If MatType <> 15 Then
+            matfile.Close()
+            MsgBox("Unsupported data format (datatype = " & MatType.ToString() & ")." & vbNewLine & "Import Aborted.", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
+            Return 0
+        End If
+        Dim infl As Stream
+        Try
+            infl = Inflate(matfile, MatLen)
+        Finally
+            matfile.Close()
+        End Try
         infl.Read(src, 0, 4)
         MatType = System.BitConverter.ToInt32(src, 0)
 
@@ -303,7 +313,7 @@ Public Class frmPatternManager
 
         infl.Read(src, 0, 9)
         infl.Read(src, 0, 1)
-        Dim MayBeComplex As Boolean = CBool(CInt(BitConverter.ToBoolean(src, 0)) And 8)
+        Dim MayBeComplex As Boolean = CBool(src(0) And 8)
         infl.Read(src, 0, 14) ' unknown bytes
 
         infl.Read(src, 0, 4)
@@ -532,6 +542,7 @@ Public Class frmPatternManager
                         Next
 
                     End If
+                    If Max = 0 Then Max = 1
 
                     Dim sc As Double = 32767 / Max
                     For nStep As Integer = 0 To nDimX - 1

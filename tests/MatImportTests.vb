@@ -1,8 +1,9 @@
 Imports ICSharpCode.SharpZipLib.Zip.Compression.Streams
 
-''' <summary>Import of MATLAB v5 files, each variable in one compressed element.</summary>
+''' <summary>Import of MATLAB v5 files, each variable in one compressed element unless a test says otherwise.</summary>
 Public Class MatImportTests
     Private ReadOnly Local As String = NewFolder()
+    Private Compressed As Boolean = True
 
     Private Shared Function Element(ByVal Type As Integer, ByVal Data() As Byte) As Byte()
         Dim Bytes As New List(Of Byte)(BitConverter.GetBytes(Type))
@@ -27,14 +28,14 @@ Public Class MatImportTests
         For Each Part As Byte() In Parts
             Matrix.AddRange(Element(DataType, Part))
         Next
+        Dim Whole() As Byte = Element(14, Matrix.ToArray())
         Dim Packed As New MemoryStream()
         Using Deflater As New DeflaterOutputStream(Packed)
-            Dim Whole() As Byte = Element(14, Matrix.ToArray())
             Deflater.Write(Whole, 0, Whole.Length)
         End Using
         Dim Header() As Byte = Text.Encoding.ASCII.GetBytes("MATLAB 5.0 MAT-file".PadRight(116) & New String(ChrW(0), 8))
         Dim FileName As String = Path.Combine(Local, Name & ".mat")
-        File.WriteAllBytes(FileName, Header.Concat({0, 1, 73, 77}).Concat(Element(15, Packed.ToArray())).ToArray())
+        File.WriteAllBytes(FileName, Header.Concat({0, 1, 73, 77}).Concat(If(Compressed, Element(15, Packed.ToArray()), Whole)).ToArray())
         Return FileName
     End Function
 
@@ -62,11 +63,15 @@ Public Class MatImportTests
     End Sub
 
     <Fact>
-    Public Sub RefusesACharArray()
+    Public Sub RefusesACharArrayAndAnUncompressedVariable()
         Dim Mat As String = MatFile("letters", 4, 0, 1, 12, 16, Text.Encoding.ASCII.GetBytes("not a signal"))
         Dim Main As frmPatternManager = Start(Local)
         Answering(AddressOf Main.bttnImport.PerformClick, Choose(Mat), Ok)
         Assert.Contains("Unsupported data format (datatype = 16)", Seen(1))
+        Compressed = False
+        Mat = MatFile("plain", 6, 0, 20, 1, 9, Doubles(20, Function(n) n), Doubles(20, Function(n) -n))
+        Answering(AddressOf Main.bttnImport.PerformClick, Choose(Mat), Ok)
+        Assert.Contains("Unsupported data format (datatype = 14)", Seen(1))
         Assert.Empty(Main.lvLocal.Items)
         Main.Close()
     End Sub
