@@ -126,7 +126,12 @@ Public Class frmAaciiImport
                     OneLine = Lines(0)
 
                 End If
-                Lines = OneLine.Split(CChar(IQSep))
+                If IQSep.EndsWith(ControlChars.Lf) Then
+                    ' Line breaks part every value, so the values are the lines after the skipped ones.
+                    Lines = Lines.Skip(If(SkipLines, SkippedLines, 0)).ToArray()
+                Else
+                    Lines = OneLine.Split(CChar(IQSep))
+                End If
 
             End If
             ' Sizing uses floating division rounded by CInt, which rounds halves to even. With 2

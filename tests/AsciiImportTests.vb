@@ -34,7 +34,7 @@ Public Class AsciiImportTests
     End Sub
 
     <Fact>
-    Public Sub SemicolonPairsAndOneLineRecordsArePreviewed()
+    Public Sub SemicolonPairsOneLineRecordsAndOneValueALineArePreviewed()
         Dim Found As New List(Of String)
         Dim Look As Action(Of frmAaciiImport) = Sub(f) Found.Add(f.LabelPreview.Text & " " & f.Max.ToString())
         ' Beside semicolons, a comma groups digits.
@@ -52,7 +52,15 @@ Public Class AsciiImportTests
                                            Look(f)
                                            f.bttnCancel.PerformClick()
                                        End Sub))
-        Assert.Equal({"Import Preview:  12 I/Q values found. 1234", "Import Preview:  30 I/Q values found. 1", "Import Preview:  20 I/Q values found. 1"}, Found)
+        Import("onebyone.txt", "I then Q" & vbLf & Pairs(15, "{0}" & vbLf & "{1}" & vbLf),
+               Fill(Of frmAaciiImport)(Sub(f)
+                                           f.radioIQLF.Checked = True
+                                           f.radioRecordLF.Checked = True
+                                           Look(f)
+                                           f.bttnCancel.PerformClick()
+                                       End Sub))
+        Assert.Equal({"Import Preview:  12 I/Q values found. 1234", "Import Preview:  30 I/Q values found. 1", "Import Preview:  20 I/Q values found. 1",
+                      "Import Preview:  15 I/Q values found. 1"}, Found)
         Assert.Empty(Directory.GetFiles(Local, "*.vsg"))
         Main.Close()
     End Sub
