@@ -61,6 +61,7 @@ Public Class frmAaciiImport
         If Not Inited Then Exit Sub
         If Not System.IO.File.Exists(MyFilename) Then Exit Sub
 
+        If MyBitmap IsNot Nothing Then MyBitmap.Dispose()
         MyBitmap = New Bitmap(Me.pnlPreview.Width, Me.pnlPreview.Height)
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         g.FillRectangle(Brushes.White, 0, 0, MyBitmap.Width, MyBitmap.Height)
@@ -241,10 +242,13 @@ Public Class frmAaciiImport
         End If
 
         ' This draws at once. Later repaints come from the cached MyBitmap in pnlPreview_Paint.
-        Me.pnlPreview.CreateGraphics().DrawImage(MyBitmap, 0, 0)
+        Using OnScreen As Graphics = Me.pnlPreview.CreateGraphics()
+            OnScreen.DrawImage(MyBitmap, 0, 0)
+        End Using
 
         MyFont.Dispose()
         TextBrush.Dispose()
+        g.Dispose()
 
 
     End Sub

@@ -80,7 +80,7 @@ Public Class frmPatternManager
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'read registry to get current IP, local folder path and other variables
         Dim regKey As RegistryKey
-        regKey = Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp")
+        Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp").Close()
         regKey = Registry.CurrentUser.OpenSubKey("Software\CYRIREX\CurrentApp", False)
         sCurrentIP = regKey.GetValue("CurrentIP", "0.0.0.0")
         ConnectionMode = regKey.GetValue("ConnectionMode", "1")
@@ -107,7 +107,7 @@ Public Class frmPatternManager
     Private Sub frmPatternManager_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'set registry variables so we can use better values next time
         Dim regKey As RegistryKey
-        regKey = Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp")
+        Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp").Close()
         regKey = Registry.CurrentUser.OpenSubKey("Software\CYRIREX\CurrentApp", True)
         regKey.SetValue("PatternFolder", LocalPath)
         regKey.SetValue("ResampleMode", ResampleMode)
@@ -930,6 +930,7 @@ Public Class frmPatternManager
         Dim Bandwidth As Single
         Dim Count As Integer = Eyes.Length
         Dim nDecimate As Integer 'decimation factor for samples with minimial amounts of motion within pixel
+        If MyBitmap IsNot Nothing Then MyBitmap.Dispose()
         MyBitmap = New Bitmap(pnlGraph.Width, pnlGraph.Height)
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         g.FillRectangle(Brushes.Black, 0, 0, MyBitmap.Width, MyBitmap.Height)
@@ -1030,7 +1031,10 @@ Public Class frmPatternManager
         TransparentWrite("Q", 2, MyBitmap.Height / 3 + 2, g)
 
         TransparentWrite("Magnitude", 2, 2 * MyBitmap.Height / 3 + 2, g)
-        pnlGraph.CreateGraphics.DrawImage(MyBitmap, 0, 0)
+        g.Dispose()
+        Using OnScreen As Graphics = pnlGraph.CreateGraphics
+            OnScreen.DrawImage(MyBitmap, 0, 0)
+        End Using
 
 
         Me.Cursor = Cursors.Default
@@ -1183,6 +1187,7 @@ Public Class frmPatternManager
         Dim MyBrush As System.Drawing.SolidBrush
         MyBrush = New SolidBrush(Color.FromArgb(100, 0, 0, 0))
         ctlGraphics.FillRectangle(MyBrush, X, Y, Width, Height)
+        MyBrush.Dispose()
         MyBrush = New System.Drawing.SolidBrush(Color.FromArgb(255, 255, 255))
         ctlGraphics.DrawString(Text, Txp2, MyBrush, X, Y)
         Txp2.Dispose()
