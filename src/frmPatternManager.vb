@@ -77,7 +77,7 @@ Public Class frmPatternManager
     WithEvents frmEdit As frmHeaderEdit
 
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPatternManager_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'read registry to get current IP, local folder path and other variables
         Dim regKey As RegistryKey
         Registry.CurrentUser.CreateSubKey("Software\CYRIREX\CurrentApp").Close()
@@ -1944,7 +1944,7 @@ Public Class frmPatternManager
         scrlSlide.Maximum = pnlGraph.Width
     End Sub
 
-    Private Sub MyFilter_Hello(ByVal Delta As Short, ByVal X As Integer, ByVal Y As Integer) Handles MyFilter.Hello
+    Private Sub MyFilter_MouseWheel(ByVal Delta As Short, ByVal X As Integer, ByVal Y As Integer) Handles MyFilter.MouseWheel
         Dim p As Rectangle
         p = pnlGraph.RectangleToScreen(pnlGraph.ClientRectangle)
         Dim Pos As Point

@@ -14,7 +14,7 @@ Public Class MyAppFilter
     ''' Raised once for every WM_MOUSEWHEEL the application receives, before the target control gets
     ''' it.
     ''' </summary>
-    Public Event Hello(ByVal Delta As Short, ByVal X As Integer, ByVal Y As Integer)
+    Public Event MouseWheel(ByVal Delta As Short, ByVal X As Integer, ByVal Y As Integer)
 
     ' Mouse events.
     Private Const WM_MOUSEWHEEL As Integer = &H20A
@@ -38,7 +38,7 @@ Public Class MyAppFilter
             Dim X As Integer = CInt(m.LParam.ToInt64() << 48 >> 48)
             Dim Y As Integer = CInt(m.LParam.ToInt64() << 32 >> 48)
 
-            RaiseEvent Hello(Delta, X, Y)
+            RaiseEvent MouseWheel(Delta, X, Y)
         End If
     End Function
 End Class
