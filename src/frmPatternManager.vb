@@ -946,27 +946,27 @@ Public Class frmPatternManager
         xWidth = (Count - 1) * xScale
         xLeft = scrlSlide.Value / scrlSlide.Maximum * (MyBitmap.Width - xWidth)
 
-        Dim foreRed As Pen
+        Dim QPen As Pen
 
-        Dim flr As Pen = New Pen(Color.Gray, 3)
+        Dim GridPen As Pen = New Pen(Color.Gray, 3)
 
         Dim CenterLine As Integer = MyBitmap.Height / 3
-        Dim az As Double, bz As Double 'end and start of the displayed time range
+        Dim RangeEnd As Double, RangeStart As Double 'end and start of the displayed time range
 
-        Dim el As Pen
-        Dim mg As Pen
-        el = New Pen(Color.Yellow)
-        foreRed = New Pen(Color.Green)
+        Dim IPen As Pen
+        Dim MagnitudePen As Pen
+        IPen = New Pen(Color.Yellow)
+        QPen = New Pen(Color.Green)
 
         nDecimate = Math.Max(1, 0.25 / xScale)
 
-        g.DrawLine(flr, 0, MyBitmap.Height \ 3 - 1, MyBitmap.Width, MyBitmap.Height \ 3 - 1)
-        g.DrawLine(flr, 0, 2 * MyBitmap.Height \ 3 - 1, MyBitmap.Width, 2 * MyBitmap.Height \ 3 - 1)
-        flr.Width = 1
+        g.DrawLine(GridPen, 0, MyBitmap.Height \ 3 - 1, MyBitmap.Width, MyBitmap.Height \ 3 - 1)
+        g.DrawLine(GridPen, 0, 2 * MyBitmap.Height \ 3 - 1, MyBitmap.Width, 2 * MyBitmap.Height \ 3 - 1)
+        GridPen.Width = 1
 
-        g.DrawLine(flr, 0, MyBitmap.Height \ 6, MyBitmap.Width, MyBitmap.Height \ 6)
-        g.DrawLine(flr, 0, 3 * MyBitmap.Height \ 6, MyBitmap.Width, 3 * MyBitmap.Height \ 6)
-        flr.Dispose()
+        g.DrawLine(GridPen, 0, MyBitmap.Height \ 6, MyBitmap.Width, MyBitmap.Height \ 6)
+        g.DrawLine(GridPen, 0, 3 * MyBitmap.Height \ 6, MyBitmap.Width, 3 * MyBitmap.Height \ 6)
+        GridPen.Dispose()
 
 
         yScale = MyBitmap.Height / 3 / (MaxY - MinY)
@@ -979,27 +979,27 @@ Public Class frmPatternManager
 
                 Pos1 = yScale * (MaxY - Eyes(i - nDecimate))
                 Pos2 = yScale * (MaxY - Eyes(i))
-                g.DrawLine(el, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
+                g.DrawLine(IPen, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
 
 
                 Pos1 = CenterLine + yScale * (MaxY - Qs(i - nDecimate))
                 Pos2 = CenterLine + yScale * (MaxY - Qs(i))
-                g.DrawLine(foreRed, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
+                g.DrawLine(QPen, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
                 If (xLeft + i * xScale) >= MyBitmap.Width Then
                     Exit For
                 End If
 
             End If
         Next
-        el.Dispose()
-        foreRed.Dispose()
+        IPen.Dispose()
+        QPen.Dispose()
 
         CenterLine = CenterLine * 2
         MaxY = 52000
         MinY = -1000
 
 
-        mg = New Pen(Color.LightBlue)
+        MagnitudePen = New Pen(Color.LightBlue)
         For i = (0 - xLeft) / xScale + nDecimate To Count - 1 Step nDecimate
 
             If i - nDecimate >= 0 Then
@@ -1007,24 +1007,24 @@ Public Class frmPatternManager
                 Pos1 = CenterLine + yScale * (MaxY - Math.Sqrt((Eyes(i - nDecimate) ^ 2 + (Qs(i - nDecimate) ^ 2))))
                 Pos2 = CenterLine + yScale * (MaxY - Math.Sqrt((Eyes(i) ^ 2 + (Qs(i) ^ 2))))
 
-                g.DrawLine(mg, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
+                g.DrawLine(MagnitudePen, xLeft + (i - nDecimate) * xScale, Pos1, xLeft + i * xScale, Pos2)
                 If (xLeft + i * xScale) >= MyBitmap.Width Then
                     Exit For
                 End If
             End If
         Next
-        mg.Dispose()
+        MagnitudePen.Dispose()
         Bandwidth = LocalHeader.Bandwidth / 1000000
         Dim TimeRange As Double = (MyBitmap.Width / xScale) / Bandwidth
-        az = TimeRange
-        bz = 0
+        RangeEnd = TimeRange
+        RangeStart = 0
         If scrlSlide.Value > 0 And scrlZoom.Value < 100 Then
-            bz = (0 - xLeft) / xScale / Bandwidth
-            az = (MyBitmap.Width - xLeft) / xScale / Bandwidth
+            RangeStart = (0 - xLeft) / xScale / Bandwidth
+            RangeEnd = (MyBitmap.Width - xLeft) / xScale / Bandwidth
         End If
 
         lblZoom.Text = TimeScale(CType(TimeRange, Single))
-        lblRange.Text = TimeScale(CType(bz, Single)) & " - " & TimeScale(CType(az, Single))
+        lblRange.Text = TimeScale(CType(RangeStart, Single)) & " - " & TimeScale(CType(RangeEnd, Single))
 
         TransparentWrite("I", 2, 2, g)
 
@@ -1055,34 +1055,34 @@ Public Class frmPatternManager
         MaxY = 36000
         MinY = -36000
 
-        Dim flr As Pen = New Pen(Color.Gray, 3)
-        Dim sgy As Integer
-        Dim ver As Pen
-        Dim sic As Pen
-        ver = New Pen(Color.Yellow)
-        sic = New Pen(Color.Green)
-        g.DrawLine(flr, MyBitmap.Width \ 2 - 1, 0, MyBitmap.Width \ 2 - 1, MyBitmap.Height)
-        flr.Width = 1
-        g.DrawLine(flr, MyBitmap.Width \ 4 - 1, 0, MyBitmap.Width \ 4 - 1, MyBitmap.Height)
+        Dim GridPen As Pen = New Pen(Color.Gray, 3)
+        Dim RmsAmplitude As Integer
+        Dim PointPen As Pen
+        Dim RmsPen As Pen
+        PointPen = New Pen(Color.Yellow)
+        RmsPen = New Pen(Color.Green)
+        g.DrawLine(GridPen, MyBitmap.Width \ 2 - 1, 0, MyBitmap.Width \ 2 - 1, MyBitmap.Height)
+        GridPen.Width = 1
+        g.DrawLine(GridPen, MyBitmap.Width \ 4 - 1, 0, MyBitmap.Width \ 4 - 1, MyBitmap.Height)
 
-        g.DrawLine(flr, 0, MyBitmap.Height \ 2, MyBitmap.Width \ 2, MyBitmap.Height \ 2)
-        flr.Dispose()
+        g.DrawLine(GridPen, 0, MyBitmap.Height \ 2, MyBitmap.Width \ 2, MyBitmap.Height \ 2)
+        GridPen.Dispose()
         yHeight = Math.Min(pnlGraph.ClientSize.Height, pnlGraph.ClientSize.Width / 2)
-        sgy = Math.Sqrt(2) * CalcRMS(False)
-        Pos2 = (sgy / MaxY * yHeight) / 2
+        RmsAmplitude = Math.Sqrt(2) * CalcRMS(False)
+        Pos2 = (RmsAmplitude / MaxY * yHeight) / 2
 
         For I = 1 To Count - 1
             X1 = pnlGraph.ClientSize.Width / 4 + (Eyes(I) / MaxY * yHeight) / 2
             Y = pnlGraph.ClientSize.Height / 2 - (Qs(I) / MaxY * yHeight) / 2
-            g.DrawEllipse(ver, X1, Y, 1, 1)
+            g.DrawEllipse(PointPen, X1, Y, 1, 1)
         Next
 
         X1 = pnlGraph.ClientSize.Width / 4 - Pos2
         Y = pnlGraph.ClientSize.Height / 2 - Pos2
-        g.DrawEllipse(sic, X1, Y, Pos2 * 2, Pos2 * 2)
+        g.DrawEllipse(RmsPen, X1, Y, Pos2 * 2, Pos2 * 2)
 
-        ver.Dispose()
-        sic.Dispose()
+        PointPen.Dispose()
+        RmsPen.Dispose()
 
         lblZoom.Text = ""
         lblRange.Text = ""
@@ -1101,7 +1101,7 @@ Public Class frmPatternManager
         Dim Width As Integer = pnlGraph.Width / 2 - 56
         Dim Y As Integer
         Dim Offset As Integer
-        Dim sic As Pen
+        Dim CurvePen As Pen
         Dim Height As Integer = pnlGraph.Height - 68
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         g.FillRectangle(Brushes.Black, MyBitmap.Width \ 2 + 2, 0, MyBitmap.Width \ 2, MyBitmap.Height)
@@ -1117,56 +1117,56 @@ Public Class frmPatternManager
         MaxY = 36000
         MinY = -36000
 
-        Dim flr As Pen
-        Dim sgy As Integer
+        Dim GridPen As Pen
+        Dim Division As Integer
         Dim X1 As Integer
         Dim Y2 As Integer
-        flr = New Pen(Color.FromArgb(64, 64, 64), 2)
-        sic = New Pen(Color.Yellow)
-        flr.Width = 1
+        GridPen = New Pen(Color.FromArgb(64, 64, 64), 2)
+        CurvePen = New Pen(Color.Yellow)
+        GridPen.Width = 1
 
         'Draw Horizontal Grid Lines
         Dim Scale As Integer
         Offset = g.MeasureString("1", New Font("Batan", 10)).Height / 2
 
-        For sgy = 0 To 3
+        For Division = 0 To 3
             For Scale = 1 To 10
-                Y = Top + Height - (Height * sgy / 4) - (Height / 4) * Math.Log10(Scale)
-                g.DrawLine(flr, GraphLeft + 1, Y, GraphLeft + Width - 2, Y)
+                Y = Top + Height - (Height * Division / 4) - (Height / 4) * Math.Log10(Scale)
+                g.DrawLine(GridPen, GraphLeft + 1, Y, GraphLeft + Width - 2, Y)
             Next
-            If sgy = 0 Then
+            If Division = 0 Then
                 Txt = "0.1%"
             Else
-                Txt = (10 ^ (sgy - 3)).ToString("0%")
+                Txt = (10 ^ (Division - 3)).ToString("0%")
             End If
             H = g.MeasureString(Txt, New Font("Batan", 10)).Width + 2
             TransparentWrite(Txt, GraphLeft - H, Y - Offset, g)
 
         Next
         'Draw Vertical Grid Lines
-        For sgy = 0 To 5
-            v = GraphLeft + sgy * Width \ 5
-            g.DrawLine(flr, v, Top, v, Top + Height - 2)
-            Txt = (2 * sgy).ToString()
+        For Division = 0 To 5
+            v = GraphLeft + Division * Width \ 5
+            g.DrawLine(GridPen, v, Top, v, Top + Height - 2)
+            Txt = (2 * Division).ToString()
             v = v - g.MeasureString(Txt, New Font("Batan", 10)).Width / 2
             TransparentWrite(Txt, v, Top + Height + 2, g)
         Next
-        flr.Color = Color.DarkGray
-        g.DrawRectangle(flr, GraphLeft, Top, Width, Height)
+        GridPen.Color = Color.DarkGray
+        g.DrawRectangle(GridPen, GraphLeft, Top, Width, Height)
 
         ccdf = CalcCCDF(100)
         yHeight = Math.Min(pnlGraph.ClientSize.Height, pnlGraph.ClientSize.Width / 2)
         v = GraphLeft
         H = Top + (1 - ccdf(0) / 2) * (Height - 2) / 2
 
-        For sgy = 1 To ccdf.Length - 1
+        For Division = 1 To ccdf.Length - 1
             X1 = v
             Y2 = H
-            v = GraphLeft + ((Width - 1) * sgy) / (ccdf.Length - 1)
-            H = Top + (1 - ccdf(sgy) / 2) * (Height - 2) / 2
-            g.DrawLine(sic, X1, Y2, v, H)
+            v = GraphLeft + ((Width - 1) * Division) / (ccdf.Length - 1)
+            H = Top + (1 - ccdf(Division) / 2) * (Height - 2) / 2
+            g.DrawLine(CurvePen, X1, Y2, v, H)
         Next
-        sic.Dispose()
+        CurvePen.Dispose()
         TransparentWrite("CCDF", GraphLeft, 6, g)
         Txt = "Signal Range (dB)"
         v = GraphLeft + (Width - g.MeasureString(Txt, New Font("Batan", 10)).Width) / 2
@@ -1179,9 +1179,9 @@ Public Class frmPatternManager
 
     Private Sub TransparentWrite(ByVal Text As String, ByVal X As Integer, ByVal Y As Integer, ByVal ctlGraphics As Graphics)
         'display text over a translucent box
-        Dim Txp2 As New Font("Batang", 10)
-        Dim Width As Integer = ctlGraphics.MeasureString(Text, Txp2).Width
-        Dim Height As Integer = ctlGraphics.MeasureString(Text, Txp2).Height
+        Dim LabelFont As New Font("Batang", 10)
+        Dim Width As Integer = ctlGraphics.MeasureString(Text, LabelFont).Width
+        Dim Height As Integer = ctlGraphics.MeasureString(Text, LabelFont).Height
 
 
         Dim MyBrush As System.Drawing.SolidBrush
@@ -1189,8 +1189,8 @@ Public Class frmPatternManager
         ctlGraphics.FillRectangle(MyBrush, X, Y, Width, Height)
         MyBrush.Dispose()
         MyBrush = New System.Drawing.SolidBrush(Color.FromArgb(255, 255, 255))
-        ctlGraphics.DrawString(Text, Txp2, MyBrush, X, Y)
-        Txp2.Dispose()
+        ctlGraphics.DrawString(Text, LabelFont, MyBrush, X, Y)
+        LabelFont.Dispose()
         MyBrush.Dispose()
     End Sub
     Private Function TimeScale(ByVal microsecs As Single) As String
