@@ -6,8 +6,7 @@
 Friend Class Resampler
 
     ''' <summary>
-    ''' Filter table entries per input sample. lrsFilterUp scales its phase by a literal 128, so the
-    ''' two must stay equal.
+    ''' Filter table entries per input sample.
     ''' </summary>
     Private Const Npc As Integer = 128 '* Number of precalculate, Interpolation table */
     Private Const PI As Double = 3.141592653589793#
@@ -193,10 +192,10 @@ Friend Class Resampler
         ' slope.
         For c = 0 To Nwing - 2
             '* Derivative of filter coeffs */
-            nReturned.ImpD(c) = CType(nReturned.Imp(c + 1) - nReturned.Imp(c), Single)
+            nReturned.ImpD(c) = nReturned.Imp(c + 1) - nReturned.Imp(c)
         Next
         '* Last coeff. not interpolated */
-        nReturned.ImpD(c) = CType(-nReturned.Imp(c), Single)
+        nReturned.ImpD(c) = -nReturned.Imp(c)
 
         '* Make Xoff the larger */
 
@@ -376,7 +375,7 @@ Friend Class Resampler
             '*      find enough data to read in Then set flag lrs_lastFlag which will
             '*      allow  the output to flush it self and also return the value Nout
             '*      which will let us know when to stop requesting. */
-            Nx = CInt(If(lastFlag And (inBufferUsed = inBufferLen), 1, 0))
+            Nx = If(lastFlag And (inBufferUsed = inBufferLen), 1, 0)
             ' On the last call, once all input is in X, Xoff zeros follow the data and everything
             ' up to Xread is converted. Otherwise Time runs from Xoff to Xread - Xoff, keeping
             ' Xoff samples as look-ahead. For example, Xread 4096 and Xoff 22 convert 4052.
@@ -503,7 +502,7 @@ Friend Class Resampler
         ' Sum of ((x / 2)^n / n!)^2, where each term is the previous one times (halfx / n)^2. At
         ' least one term is added; Izero(0) = 1.
         Do
-            temp = halfx / CDbl(n)
+            temp = halfx / n
             n += 1
             temp *= temp
             u *= temp
@@ -539,7 +538,7 @@ Friend Class Resampler
         ' Calculate Filter coeffs: 
         ' Ideal Lowpass                           
         ' Calculate and Apply Kaiser window 
-        temp1 = 1.0 / CDbl(N - 1)
+        temp1 = 1.0 / (N - 1)
         ' This is the limit of Sin(2 * temp * frq) / temp as temp goes to 0. N must be at least 2,
         ' and c must hold N entries.
         c(0) = 2.0 * frq
@@ -547,7 +546,7 @@ Friend Class Resampler
             ' j / Num is the distance in input samples. With Num 128 and frq 0.45, the sinc
             ' crosses zero every 128 / 0.9, about 142.2 entries.
             temp = PI * j / Num
-            c(j) = Math.Sin(2.0 * temp * frq) / CDbl(temp)
+            c(j) = Math.Sin(2.0 * temp * frq) / temp
 
             ' Kaiser window: Izero(Beta * Sqrt(1 - (j / (N - 1))^2)) / Izero(Beta), which is 1 at
             ' the center and 1 / Izero(Beta) at j = N - 1.
@@ -582,24 +581,23 @@ Friend Class Resampler
         Dim v As Single
         Dim Hp As Integer
         Dim Ho As Integer
-        Dim End_Renamed As Integer
+        Dim WingEnd As Integer
         Dim T As Double
 
-        End_Renamed = Nwing - 1
+        WingEnd = Nwing - 1
         T = 0
         Ho = 0
         v = 0.0!
 
         ' Ph -> which filter to use, FRAC(Ph) -> how far 
         '          (in sample) to interpolate */
-        Ph *= 128
+        Ph *= Npc
         Hp = CInt(Int(Ph))
 
         '* Calculate the closest filter from Ph. */
         '* Calculate how far we need to interpolate. */
         If (Interp) Then
-            ' The 128 applied to Ph above must equal Npc. T is the fraction between table entries
-            ' used to scale ImpD.
+            ' T is the fraction between table entries used to scale ImpD.
             Ho = CInt(Int(Ph))
             T = Ph - Math.Floor(Ph)
         End If
@@ -610,7 +608,7 @@ Friend Class Resampler
         If (Inc = 1) Then
             ' If doing right wing...  
             '                              ...drop extra coeff, so when Ph is 
-            End_Renamed = End_Renamed - 1
+            WingEnd = WingEnd - 1
             If (Ph = 0.0) Then
                 '  0.5, we don't do too many multiplies 
                 Hp += Npc
@@ -620,7 +618,7 @@ Friend Class Resampler
         If (Interp) Then
             ' Each step moves Npc entries, so a wing has at most (nMult - 1) / 2 taps: 5 for nMult
             ' 11, 17 for 35.
-            While (Hp < End_Renamed)
+            While (Hp < WingEnd)
                 '* get the filter value and interpolate with the filter delta */
                 a = Imp(Hp)
                 a = CSng(a + ImpD(Ho) * T)
@@ -632,7 +630,7 @@ Friend Class Resampler
                 Xp = Xp + Inc
             End While
         Else
-            While (Hp < End_Renamed)
+            While (Hp < WingEnd)
                 a = Imp(Hp)
                 a *= X(Xp)
                 v += a
@@ -665,11 +663,11 @@ Friend Class Resampler
         Dim T As Single
         Dim v As Single
         Dim Ho As Integer
-        Dim End_Renamed As Integer
+        Dim WingEnd As Integer
         Dim Hp As Double
         Dim Temp As Integer
 
-        End_Renamed = Nwing - 1
+        WingEnd = Nwing - 1
         Ho = 0
         v = 0.0!
 
@@ -679,7 +677,7 @@ Friend Class Resampler
         If (Inc = 1) Then
             ' If doing right wing... 
             ' Drop extra coeff, so when Ph 
-            End_Renamed = End_Renamed - 1
+            WingEnd = WingEnd - 1
             ' The same right-wing rules as lrsFilterUp apply, with dhb in place of Npc.
             If (Ph = 0.0) Then Hp += dhb
             '  0.5, we don't do too many muliplies */
@@ -687,7 +685,7 @@ Friend Class Resampler
 
         If (Interp) Then
             Temp = CInt(Int(Hp))
-            While (Temp < End_Renamed)
+            While (Temp < WingEnd)
                 a = Imp(Temp)
                 Ho = CInt(Int(Hp))
                 ' T scales the slope between Imp(Ho) and Imp(Ho + 1).
@@ -702,7 +700,7 @@ Friend Class Resampler
         Else
             '* Get Value to Filter, Make Temp Point To The Current Filter Value*/
             Temp = CInt(Int(Hp))
-            While (Temp < End_Renamed)
+            While (Temp < WingEnd)
                 a = Imp(Temp)
                 a *= X(Xp)
                 v += a
