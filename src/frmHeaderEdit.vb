@@ -11,8 +11,8 @@ Public Class frmHeaderEdit
         SetMaxRMS()
         ' Before a rate is selected, ResampleLength falls through to 12.5 MHz. Setting
         ' SelectedIndex below raises SelectedIndexChanged, which rewrites both labels.
-        radioResampleSize.Text = "Smaller file (" & modCYRIREX.FileSizeToSTring(ResampleLength(0)) & ")"
-        radioResampleSmooth.Text = "Smoother transition (" & modCYRIREX.FileSizeToSTring(ResampleLength(1)) & ")"
+        radioResampleSize.Text = "Smaller file (" & modCYRIREX.FileSizeToString(ResampleLength(0)) & ")"
+        radioResampleSmooth.Text = "Smoother transition (" & modCYRIREX.FileSizeToString(ResampleLength(1)) & ")"
         Dim t As Single = Val(txtBandwidth.Text.Replace(",", ""))
 
         If t <= 1.625 Then
@@ -137,8 +137,8 @@ Public Class frmHeaderEdit
     End Sub
 
     Private Sub cmboSampleRate_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmboSampleRate.SelectedIndexChanged
-        radioResampleSize.Text = "Smaller file (" & modCYRIREX.FileSizeToSTring(ResampleLength(0)) & ")"
-        radioResampleSmooth.Text = "Smoother transition (" & modCYRIREX.FileSizeToSTring(ResampleLength(1)) & ")"
+        radioResampleSize.Text = "Smaller file (" & modCYRIREX.FileSizeToString(ResampleLength(0)) & ")"
+        radioResampleSmooth.Text = "Smoother transition (" & modCYRIREX.FileSizeToString(ResampleLength(1)) & ")"
     End Sub
 
     Public Event ScaleRMS(ByRef NewValue As Integer)

@@ -249,7 +249,7 @@ Public Module modCYRIREX
     ''' The thresholds are decimal but the division is by 1024. 999 gives "999" with no unit, 1500
     ''' gives "1.5 KB" and 2000000 gives "1.9 MB".
     ''' </summary>
-    Function FileSizeToSTring(ByVal Size As Integer) As String
+    Function FileSizeToString(ByVal Size As Integer) As String
         If Size < 1000 Then
             Return Size.ToString
         ElseIf Size < 1000 * 1000 Then

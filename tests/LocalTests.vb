@@ -136,7 +136,7 @@ Public Class LocalTests
 
     <Fact>
     Public Sub SizesAndLengthsFollowTheirRules()
-        Assert.Equal({"999", "1.5 KB", "1.9 MB"}, {999, 1500, 2000000}.Select(AddressOf modCYRIREX.FileSizeToSTring))
+        Assert.Equal({"999", "1.5 KB", "1.9 MB"}, {999, 1500, 2000000}.Select(AddressOf modCYRIREX.FileSizeToString))
         Assert.Equal({12, 8}, {modCYRIREX.MakeMultipleOf(4, 10), modCYRIREX.MakeMultipleOf(4, 8)})
     End Sub
 End Class
