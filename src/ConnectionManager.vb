@@ -7,7 +7,7 @@ Public Class ConnectionManager
     ''' <summary>
     ''' Cleared when each forwarded call ends, also when it throws.
     ''' </summary>
-    Private Shadows InConnectionManager As Boolean
+    Private InConnectionManager As Boolean
 
     Public Sub New()
         'In and out, wash and brush
@@ -118,7 +118,6 @@ Public Class ConnectionManager
 
         InConnectionManager = True
         Try
-            GetDirectoryTree = ""
             GetDirectoryTree = modCYRIREX.SHConnection.GetDirectoryTree
         Finally
             InConnectionManager = False
@@ -130,7 +129,6 @@ Public Class ConnectionManager
 
         InConnectionManager = True
         Try
-            GetDirectory = ""
             GetDirectory = modCYRIREX.SHConnection.GetDirectory
         Finally
             InConnectionManager = False

@@ -82,7 +82,7 @@ Public Module modCYRIREX
             Else
                 Description = "Unsaved file."
             End If
-        Else : End If
+        End If
         Return Description
     End Function
     ''' <summary>
