@@ -14,8 +14,8 @@ Public Class frmMATImport
         iTabs(0) = 50
         iTabs(1) = 80
 
-        SetTabStops(txtFileSummary.Handle, 203, UBound(iTabs) + 1, iTabs(0))
-        SetTabStops(txtFileSummary.Handle, 203, UBound(iTabs) + 1, iTabs(0))
+        SetTabStops(txtFileSummary.Handle, EM_SETTABSTOPS, UBound(iTabs) + 1, iTabs(0))
+        SetTabStops(txtFileSummary.Handle, EM_SETTABSTOPS, UBound(iTabs) + 1, iTabs(0))
 
         txtFileSummary.Text = FileInfo
 

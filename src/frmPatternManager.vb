@@ -1534,7 +1534,7 @@ Public Class frmPatternManager
                     Dim filename As String
                     fileBits = File.ReadAllBytes(tempPath)
                     Dim nBlock As Integer = 4096
-                    For nCount = 0 To (thisFile.Length - 4096) \ 128 - 1
+                    For nCount = 0 To (thisFile.Length - nBlock) \ 128 - 1
                         filename = zTrim(Enc.GetString(fileBits, nBlock + nCount * 128, 24))
 
                         thisItem = Me.lvRemote.Items.Add(filename)
@@ -1593,7 +1593,7 @@ Public Class frmPatternManager
         Me.Cursor = Cursors.Default
 
     End Sub
-    Private Function CalcRMS(ByVal bScale As Boolean, Optional ByVal TargetRMS As Integer = 6000) As Integer
+    Private Function CalcRMS(ByVal bScale As Boolean, Optional ByVal TargetRMS As Integer = MinRMS) As Integer
         Dim mx As Integer = 0
         Dim mq As Integer = 0
         Dim ssI As Long
@@ -1706,7 +1706,7 @@ Public Class frmPatternManager
         Dim len As Integer = Eyes.Length
         Dim nAmp(Points) As Integer 'amplitude distribution
         Dim A As Long = 0
-        Dim rms As Integer = CalcRMS(False, 6000)
+        Dim rms As Integer = CalcRMS(False, MinRMS)
 
         For n As Integer = 0 To len - 1
             A = Eyes(n) * Eyes(n)
