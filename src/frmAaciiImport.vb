@@ -52,7 +52,7 @@ Public Class frmAaciiImport
     End Sub
 
     Private Sub pnlPreview_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlPreview.Paint
-        e.Graphics.DrawImage(CType(MyBitmap, Image), 0, 0)
+        e.Graphics.DrawImage(MyBitmap, 0, 0)
     End Sub
 
     Private Sub DrawPreview()

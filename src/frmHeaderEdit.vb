@@ -72,9 +72,7 @@ Public Class frmHeaderEdit
                 SetMaxRMS()
                 c.Dispose()
             Else
-                Dim msg As String
-                msg = "Invalid entry for minimum RMS value."
-                MsgBox(msg, MsgBoxStyle.Critical)
+                MsgBox("Invalid entry for minimum RMS value.", MsgBoxStyle.Critical)
             End If
         End If
     End Sub
@@ -92,7 +90,7 @@ Public Class frmHeaderEdit
             Else
                 nRate = 12.5
             End If
-            RaiseEvent ResampleData(nRate, CInt(SampleMode))
+            RaiseEvent ResampleData(nRate, SampleMode)
 
             txtBandwidth.Text = nRate.ToString("#0.000 MHz")
             SetMaxRMS()
@@ -145,11 +143,9 @@ Public Class frmHeaderEdit
 
     Private Sub SetMaxRMS()
         Dim NewValue As Integer = 0
-        Dim minMSG As String
         ' NewValue stays 0 when no handler is attached.
         RaiseEvent ScaleRMS(NewValue)
-        minMSG = "Maximum value without clipping: " & NewValue.ToString("#,#0")
-        lblMinRMS.Text = minMSG
+        lblMinRMS.Text = "Maximum value without clipping: " & NewValue.ToString("#,#0")
     End Sub
 
     Private Function ResampleLength(ByVal SampleMode As Integer) As Integer
@@ -183,7 +179,7 @@ Public Class frmHeaderEdit
                 ' stops after one pass; otherwise passes are added until it is under 0.1. For
                 ' 260.26 the residuals are 0.26, 0.48, 0.22, 0.04, so it stops at i = 4 with
                 ' 1041.04.
-                Residual = 0.5 - Math.Abs(Int((LastSampleIndex)) + 0.5 - LastSampleIndex)
+                Residual = 0.5 - Math.Abs(Int(LastSampleIndex) + 0.5 - LastSampleIndex)
             Loop Until Residual < 0.1 Or SampleMode = 0
 
             ' The result is 4 times the rounded sample count. Rates at 2 MHz and above first pass

@@ -32,7 +32,7 @@ Public Class frmMATImport
     Private Sub bttnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnOk.Click
         Dim IsOk As Boolean
 
-        't Validate the Import Rate value
+        ' Validate the Import Rate value
         IsOk = (txtImportSampeRate.Text.Length > 0)
         If (IsOk = True) Then
             IsOk = IsNumeric(txtImportSampeRate.Text)

@@ -49,7 +49,7 @@ Public Class frmPatternManager
     'Current pattern header values
     Private Sorting As SortOrder = SortOrder.Descending
 
-    Dim ActiveColor As System.Drawing.Color = Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(240, Byte), Integer))
+    Dim ActiveColor As System.Drawing.Color = Color.FromArgb(240, 255, 240)
 
     Public Enum HeadModes As Integer
         Local = 0
@@ -152,11 +152,6 @@ Public Class frmPatternManager
             Filename = dlgLoad.FileName
             If File.Exists(Filename) Then
                 Samples = 0 'reset buffer length to 0
-
-                Dim Msg As String
-                Msg = "Imported file: " & vbTab & Path.GetFileName(Filename) & vbNewLine
-                Msg = Msg & FileDescription(Filename)
-
 
                 If Path.GetExtension(Filename).ToLower = ".txt" Then
                     Samples = ASCIIImport(Filename)
@@ -369,7 +364,6 @@ Public Class frmPatternManager
             [Rem] = [Rem] & " Data type:" & vbTab & MATtypes(MatType)
         End If
 
-        Dim Res As Short = 0
         If nDimX < 0 OrElse nDimX > infl.Length - infl.Position Then
             Abort = True
             Cause = "Invalid dimensions: " & nDimX.ToString()
@@ -876,7 +870,6 @@ Public Class frmPatternManager
             If lvLocal.SelectedItems.Count <= 0 Then Return
             Dim PatFile As String = LocalPath & "\" & lvLocal.SelectedItems(0).Text & ".vsg"
             If File.Exists(PatFile) = False Then Return
-            Dim sOut As String = ""
             Dim Enc As System.Text.Encoding
             Dim Buffer() As Byte
             Dim thisFile As FileStream
@@ -1023,8 +1016,8 @@ Public Class frmPatternManager
             RangeEnd = (MyBitmap.Width - xLeft) / xScale / Bandwidth
         End If
 
-        lblZoom.Text = TimeScale(CType(TimeRange, Single))
-        lblRange.Text = TimeScale(CType(RangeStart, Single)) & " - " & TimeScale(CType(RangeEnd, Single))
+        lblZoom.Text = TimeScale(TimeRange)
+        lblRange.Text = TimeScale(RangeStart) & " - " & TimeScale(RangeEnd)
 
         TransparentWrite("I", 2, 2, g)
 
@@ -1194,7 +1187,6 @@ Public Class frmPatternManager
         MyBrush.Dispose()
     End Sub
     Private Function TimeScale(ByVal microsecs As Single) As String
-        TimeScale = ""
         If microsecs < 1000 Then
             TimeScale = microsecs.ToString("#,##0.00 µs")
         ElseIf microsecs < 1000000 Then
@@ -1341,7 +1333,7 @@ Public Class frmPatternManager
             thisFile.Write(buffer, 0, buffer.Length)
 
             nValue = Math.Max(Math.Min(Qs(nIndex), 32767), -32768)
-            buffer = BitConverter.GetBytes(CType(nValue, Short))
+            buffer = BitConverter.GetBytes(nValue)
             thisFile.Write(buffer, 0, buffer.Length)
         Next
         thisFile.Close()
@@ -1844,7 +1836,6 @@ Public Class frmPatternManager
         Return FileList
     End Function
     Private Function TryConnection() As Boolean
-        Dim connected As Boolean = False
         If radioUSB.Checked Then
             ConnectionMode = ConnectionModes.ConnectViaUSB
 
@@ -1853,9 +1844,7 @@ Public Class frmPatternManager
             ConnectionMode = ConnectionModes.ConnectViaEthernet
 
         End If
-        connected = Connect2Device(False)
-
-        Return connected
+        Return Connect2Device(False)
     End Function
 
     Private Sub bttnCopy2PC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bttnCopy2PC.Click
