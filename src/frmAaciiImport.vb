@@ -43,7 +43,7 @@ Public Class frmAaciiImport
         Next I
         Me.chkSkipTop.Checked = FirstLine > 0
         ' Setting the text raises TextChanged, which stores FirstLine into SkippedLines. The
-        ' CheckedChanged raised at 460 saw an empty box and stored 0.
+        ' CheckedChanged raised just above saw an empty box and stored 0.
         If Me.chkSkipTop.Checked Then Me.txtSkipLines.Text = FirstLine.ToString
         Inited = True
         DrawPreview()
@@ -57,7 +57,8 @@ Public Class frmAaciiImport
 
     Private Sub DrawPreview()
         ' Initialize changes checkbox and textbox state before Inited is set. The handlers that
-        ' fire then update the fields but draw nothing, so the preview is built once at 463.
+        ' fire then update the fields but draw nothing, so the preview is built once, at the end of
+        ' Initialize.
         If Not Inited Then Exit Sub
         If Not System.IO.File.Exists(MyFilename) Then Exit Sub
 
@@ -80,7 +81,7 @@ Public Class frmAaciiImport
         g.DrawLine(Pens.Black, MyBitmap.Width \ 3, 0, MyBitmap.Width \ 3, MyBitmap.Height)
         g.DrawLine(Pens.Black, 2 * MyBitmap.Width \ 3, 0, 2 * MyBitmap.Width \ 3, MyBitmap.Height)
         If SkipLines Then
-            ' The band shaded here is where the skipped header lines are printed at 591.
+            ' The band shaded here is where the skipped header lines are printed below.
             g.FillRectangle(Brushes.AntiqueWhite, 0, 0, MyBitmap.Width, FontY * SkippedLines + VertPos)
             g.DrawLine(Pens.Black, 0, FontY * SkippedLines + VertPos, MyBitmap.Width, FontY * SkippedLines + VertPos)
         End If
@@ -113,7 +114,7 @@ Public Class frmAaciiImport
 
         If IQSep = LineSep Then
             Dim ValsperRecord As Integer = CInt(Val(Me.txtValuesperRecord.Text))
-            ' Empty or zero text falls back to 2, which also keeps the division at 536 from
+            ' Empty or zero text falls back to 2, which also keeps the division below from
             ' dividing by zero.
             If ValsperRecord = 0 Then ValsperRecord = 2
             Me.txtValuesperRecord.Enabled = True
@@ -138,7 +139,7 @@ Public Class frmAaciiImport
             ' Sizing uses floating division rounded by CInt, which rounds halves to even. With 2
             ' values per record, 7 fields give 3.5 - 1 = 2.5, which rounds to 2, so there are 3
             ' slots. 9 fields give 4.5 - 1 = 3.5, which rounds to 4, so there are 5 slots. Spare
-            ' slots are trimmed at 584.
+            ' slots are trimmed once the values are read.
             ReDim Eyes(CInt(Lines.Length / ValsperRecord - 1))
             ReDim Qs(CInt(Lines.Length / ValsperRecord - 1))
             If Lines.Length > ValsperRecord Then
