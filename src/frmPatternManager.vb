@@ -331,9 +331,9 @@ Public Class frmPatternManager
         infl.Read(src, 0, NameLen)
         Dim NameOfVar As String = System.Text.Encoding.ASCII.GetString(src, 0, NameLen).Trim
 
-        Dim [Rem] As String
-        [Rem] = " Imported file: " & vbTab & Path.GetFileName(Filename) & vbNewLine
-        [Rem] = [Rem] & " Variable:" & vbTab & NameOfVar & vbNewLine
+        Dim Summary As String
+        Summary = " Imported file: " & vbTab & Path.GetFileName(Filename) & vbNewLine
+        Summary = Summary & " Variable:" & vbTab & NameOfVar & vbNewLine
 
         Dim nSkip As Integer = infl.Position Mod 8
         If nSkip Then nSkip = 8 - nSkip
@@ -343,9 +343,9 @@ Public Class frmPatternManager
         infl.Read(src, 0, 4)
         MatLen = System.BitConverter.ToInt32(src, 0)
 
-        [Rem] = [Rem] & " Length:" & vbTab & infl.Length.ToString("#,##0") & vbNewLine
-        [Rem] = [Rem] & " Complex:" & vbTab & MayBeComplex.ToString & vbNewLine
-        [Rem] = [Rem] & " Dimensions:" & vbTab & nDimX.ToString("#,0") & " × " & nDimY.ToString("#,0") & vbNewLine
+        Summary = Summary & " Length:" & vbTab & infl.Length.ToString("#,##0") & vbNewLine
+        Summary = Summary & " Complex:" & vbTab & MayBeComplex.ToString & vbNewLine
+        Summary = Summary & " Dimensions:" & vbTab & nDimX.ToString("#,0") & " × " & nDimY.ToString("#,0") & vbNewLine
         Dim MATtypes(12) As String
         MATtypes(0) = ""
         MATtypes(1) = "8-bit integer"
@@ -361,7 +361,7 @@ Public Class frmPatternManager
         MATtypes(11) = ""
         MATtypes(12) = "64-bit integer"
         If MatType >= 0 AndAlso MatType < MATtypes.Length Then
-            [Rem] = [Rem] & " Data type:" & vbTab & MATtypes(MatType)
+            Summary = Summary & " Data type:" & vbTab & MATtypes(MatType)
         End If
 
         If nDimX < 0 OrElse nDimX > infl.Length - infl.Position Then
@@ -593,7 +593,7 @@ Public Class frmPatternManager
             'give user option to change
             Dim dlgImport As New frmMATImport()
             dlgImport.SampleMode = ResampleMode
-            dlgImport.Initialize([Rem])
+            dlgImport.Initialize(Summary)
 
             If dlgImport.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dim SampleRate As Single = dlgImport.SampleRate
