@@ -822,6 +822,7 @@ Public Class frmPatternManager
             Dim fnt As New Font("Arial", 10)
             'If it's NOT on the local system we need to display a warning message to the user
             If FoundLocal = False Then
+                If MyBitmap IsNot Nothing Then MyBitmap.Dispose()
                 MyBitmap = New Bitmap(pnlGraph.Width, pnlGraph.Height)
                 Dim g As Graphics = Graphics.FromImage(MyBitmap)
                 g.FillRectangle(Brushes.Black, 0, 0, MyBitmap.Width, MyBitmap.Height)
@@ -829,7 +830,8 @@ Public Class frmPatternManager
                 sMsg = "No local copy to display"
                 Dim Pos As Integer = g.MeasureString(sMsg, fnt).Width
                 g.DrawString(sMsg, fnt, Brushes.White, (MyBitmap.Width - Pos) / 2, MyBitmap.Height \ 4)
-                pnlGraph.CreateGraphics.DrawImage(MyBitmap, 0, 0)
+                g.Dispose()
+                ShowGraph()
             Else
 
                 Dim g As Graphics = Graphics.FromImage(MyBitmap)
@@ -840,9 +842,11 @@ Public Class frmPatternManager
                 Dim iHeight As Integer = g.MeasureString(sMsg, fnt).Height
                 Dim MyBrush As New SolidBrush(Color.FromArgb(100, 0, 0, 0))
                 g.FillRectangle(MyBrush, (MyBitmap.Width - iWidth) \ 2, MyBitmap.Height \ 4, iWidth, iHeight)
+                MyBrush.Dispose()
                 MyBrush = New System.Drawing.SolidBrush(Color.FromArgb(255, 255, 255))
                 g.DrawString(sMsg, fnt, MyBrush, (MyBitmap.Width - iWidth) \ 2, MyBitmap.Height \ 4)
-                pnlGraph.CreateGraphics.DrawImage(MyBitmap, 0, 0)
+                g.Dispose()
+                ShowGraph()
                 MyBrush.Dispose()
             End If
             fnt.Dispose()
@@ -1025,9 +1029,7 @@ Public Class frmPatternManager
 
         TransparentWrite("Magnitude", 2, 2 * MyBitmap.Height / 3 + 2, g)
         g.Dispose()
-        Using OnScreen As Graphics = pnlGraph.CreateGraphics
-            OnScreen.DrawImage(MyBitmap, 0, 0)
-        End Using
+        ShowGraph()
 
 
         Me.Cursor = Cursors.Default
@@ -1038,6 +1040,7 @@ Public Class frmPatternManager
         Dim Pos2 As Integer
         Dim X1 As Integer = 0
         Dim Y As Integer = 0
+        If MyBitmap IsNot Nothing Then MyBitmap.Dispose()
         MyBitmap = New Bitmap(pnlGraph.Width, pnlGraph.Height)
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         g.FillRectangle(Brushes.Black, 0, 0, MyBitmap.Width \ 2, MyBitmap.Height)
@@ -1082,7 +1085,8 @@ Public Class frmPatternManager
 
         TransparentWrite("I", 2, 6, g)
         TransparentWrite("Q", MyBitmap.Width / 2 - 20, MyBitmap.Height - 20, g)
-        pnlGraph.CreateGraphics.DrawImage(MyBitmap, 0, 0)
+        g.Dispose()
+        ShowGraph()
 
         Me.Cursor = Cursors.Default
     End Sub
@@ -1164,11 +1168,19 @@ Public Class frmPatternManager
         Txt = "Signal Range (dB)"
         v = GraphLeft + (Width - g.MeasureString(Txt, New Font("Batan", 10)).Width) / 2
         TransparentWrite("Signal Range (dB)", v, MyBitmap.Height - 20, g)
-        pnlGraph.CreateGraphics.DrawImage(MyBitmap, 0, 0)
+        g.Dispose()
+        ShowGraph()
         Me.Cursor = Cursors.Default
 
     End Sub
 
+
+    ' Copies the graph bitmap to the panel at once; later repaints come from pnlGraph_Paint.
+    Private Sub ShowGraph()
+        Using OnScreen As Graphics = pnlGraph.CreateGraphics
+            OnScreen.DrawImage(MyBitmap, 0, 0)
+        End Using
+    End Sub
 
     Private Sub TransparentWrite(ByVal Text As String, ByVal X As Integer, ByVal Y As Integer, ByVal ctlGraphics As Graphics)
         'display text over a translucent box
