@@ -719,7 +719,8 @@ Public Class frmPatternManager
             End If
         End If
     End Sub
-    Private Sub lvLocal_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvLocal.ColumnClick
+    Private Sub lvList_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvLocal.ColumnClick, lvRemote.ColumnClick
+        Dim ClickedList As ListView = DirectCast(sender, ListView)
         'toggle direction
         If Sorting = SortOrder.Ascending Then
             Sorting = SortOrder.Descending
@@ -727,12 +728,12 @@ Public Class frmPatternManager
             Sorting = SortOrder.Ascending
         End If
         'Perform sort
-        lvLocal.ListViewItemSorter = New ListViewComparer(e.Column, Sorting)
+        ClickedList.ListViewItemSorter = New ListViewComparer(e.Column, Sorting)
 
         'Sort direction arrows
         Dim HeaderText As String
-        For i As Integer = 0 To lvLocal.Columns.Count - 1
-            HeaderText = lvLocal.Columns(i).Text
+        For i As Integer = 0 To ClickedList.Columns.Count - 1
+            HeaderText = ClickedList.Columns(i).Text
             If HeaderText.StartsWith("↑ ") Or HeaderText.StartsWith("↓ ") Then HeaderText = HeaderText.Substring(2)
 
             If e.Column = i Then
@@ -742,7 +743,7 @@ Public Class frmPatternManager
                     HeaderText = "↓ " & HeaderText
                 End If
             End If
-            lvLocal.Columns(i).Text = HeaderText
+            ClickedList.Columns(i).Text = HeaderText
         Next
 
     End Sub
@@ -765,32 +766,6 @@ Public Class frmPatternManager
         bttnCopy.Enabled = False
         bttnEditHeader.Enabled = False
         bttnDelete.Enabled = False
-    End Sub
-    Private Sub lvRemote_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvRemote.ColumnClick
-        'toggle direction
-        If Sorting = SortOrder.Ascending Then
-            Sorting = SortOrder.Descending
-        Else
-            Sorting = SortOrder.Ascending
-        End If
-        'Perform sort
-        lvRemote.ListViewItemSorter = New ListViewComparer(e.Column, Sorting)
-
-        'Sort direction arrows
-        Dim HeaderText As String
-        For i As Integer = 0 To lvRemote.Columns.Count - 1
-            HeaderText = lvRemote.Columns(i).Text
-            HeaderText = HeaderText.Substring(HeaderText.IndexOf(" ") + 1)
-
-            If e.Column = i Then
-                If Sorting = SortOrder.Ascending Then
-                    HeaderText = "↑ " & HeaderText
-                Else
-                    HeaderText = "↓ " & HeaderText
-                End If
-            End If
-            lvRemote.Columns(i).Text = HeaderText
-        Next
     End Sub
     Private Sub lvRemote_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvRemote.KeyDown
         'User Pressed the refresh key - need to reload file list
