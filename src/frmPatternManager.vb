@@ -1401,7 +1401,7 @@ Public Class frmPatternManager
         n = Sampler.ResampleProcess(ch, Ratio, samples, samples.Length, 1, Samplesused, samplesout, samplesout.Length)
         ReDim Eyes(Length - 1)
         For n = 0 To Length - 1
-            Eyes(n) = samplesout(n + Ratio * Protect)
+            Eyes(n) = samplesout(n + CInt(Ratio * Protect))
         Next
 
         Sampler.ResampleClose(ch)
@@ -1431,7 +1431,7 @@ Public Class frmPatternManager
 
         ReDim Qs(Length - 1)
         For n = 0 To Length - 1
-            Qs(n) = samplesout(n + Ratio * Protect)
+            Qs(n) = samplesout(n + CInt(Ratio * Protect))
         Next
 
         Sampler.ResampleClose(ch)

@@ -46,15 +46,16 @@ Public Class HeaderEditTests
 
     ''' <summary>
     ''' The saved I and Q, away from the ends, follow WriteVsg's sine waves at the new rate: what
-    ''' a least-squares fit of each wave leaves is under 1 % of it.
+    ''' a least-squares fit of each wave leaves is under 1 % of it. Shift is how many output samples
+    ''' late the copy starts, when the whole offset it reads from was rounded up.
     ''' </summary>
-    Private Shared Sub AssertFollowsTheSignal(ByVal Saved As String, ByVal Ratio As Double)
+    Private Shared Sub AssertFollowsTheSignal(ByVal Saved As String, ByVal Ratio As Double, Optional ByVal Shift As Double = 0)
         Dim Bytes() As Byte = File.ReadAllBytes(Saved)
         Dim Count As Integer = (Bytes.Length - 272) \ 4
         Dim Middle = Enumerable.Range(Count \ 10, Count * 8 \ 10)
         Dim Fits = Sub(Offset As Integer, Wave As Func(Of Double, Double))
                        Dim Got() As Double = Middle.Select(Function(m) CDbl(BitConverter.ToInt16(Bytes, 272 + 4 * m + Offset))).ToArray()
-                       Dim Ideal() As Double = Middle.Select(Function(m) Wave(m / Ratio)).ToArray()
+                       Dim Ideal() As Double = Middle.Select(Function(m) Wave((m + Shift) / Ratio)).ToArray()
                        Dim Gain As Double = Got.Zip(Ideal, Function(g, i) g * i).Sum() / Ideal.Sum(Function(i) i * i)
                        Dim Left As Double = Got.Zip(Ideal, Function(g, i) (g - Gain * i) ^ 2).Sum() / Ideal.Sum(Function(i) (Gain * i) ^ 2)
                        Assert.InRange(Math.Sqrt(Left), 0, 0.01)
@@ -78,6 +79,21 @@ Public Class HeaderEditTests
         Assert.Equal("Smaller file (1.0 KB)", Label)
         AssertSaved(Main, Saved, 1625000, 1040)
         AssertFollowsTheSignal(Saved, 0.26)
+
+        ' 252 samples halved: the copy starts at 32 for 0.5 x 63, and must then read consecutive samples.
+        Dim ShortFile As String = Path.Combine(Local, "Short.vsg")
+        WriteVsg(ShortFile, "ShortPat", "Short pattern", 252, 12500000)
+        Raise(Main.lvLocal, "OnKeyDown", New KeyEventArgs(Keys.F5))
+        SelectRows(Main.lvLocal, "Short")
+        Saved = Path.Combine(Local, "Half.vsg")
+        Edit(Fill(Of frmHeaderEdit)(Sub(f)
+                                        f.cmboSampleRate.SelectedIndex = 1
+                                        f.radioResampleSize.Checked = True
+                                        f.bttnResample.PerformClick()
+                                        f.bttnCancel.PerformClick()
+                                    End Sub), Choose(Saved))
+        AssertSaved(Main, Saved, 6250000, 504)
+        AssertFollowsTheSignal(Saved, 0.5, 0.5)
         Main.Close()
     End Sub
 
