@@ -64,17 +64,24 @@ Public Class HeaderEditTests
         Fits(2, Function(t) Math.Sin(t / 5))
     End Sub
 
-    <Fact>
-    Public Sub SmallerFileResamplesToTheSizeItsLabelAnnounces()
-        Dim Saved As String = Path.Combine(Local, "Smaller.vsg")
+    ''' <summary>Resamples the selected pattern to the rate at RateIndex, saves it as Saved, and returns the chosen option's label.</summary>
+    Private Function Resample(ByVal RateIndex As Integer, ByVal Smooth As Boolean, ByVal Saved As String) As String
         Dim Label As String = ""
         Edit(Fill(Of frmHeaderEdit)(Sub(f)
-                                        f.cmboSampleRate.SelectedIndex = 0
-                                        f.radioResampleSize.Checked = True
-                                        Label = f.radioResampleSize.Text
+                                        Dim Mode As RadioButton = If(Smooth, f.radioResampleSmooth, f.radioResampleSize)
+                                        f.cmboSampleRate.SelectedIndex = RateIndex
+                                        Mode.Checked = True
+                                        Label = Mode.Text
                                         f.bttnResample.PerformClick()
                                         f.bttnCancel.PerformClick()
                                     End Sub), Choose(Saved))
+        Return Label
+    End Function
+
+    <Fact>
+    Public Sub SmallerFileResamplesToTheSizeItsLabelAnnounces()
+        Dim Saved As String = Path.Combine(Local, "Smaller.vsg")
+        Dim Label As String = Resample(0, False, Saved)
         ' 1001 samples at 6.25 MHz make 260.26 at 1.625 MHz: 260 samples of 4 bytes in one pass.
         Assert.Equal("Smaller file (1.0 KB)", Label)
         AssertSaved(Main, Saved, 1625000, 1040)
@@ -86,12 +93,7 @@ Public Class HeaderEditTests
         Raise(Main.lvLocal, "OnKeyDown", New KeyEventArgs(Keys.F5))
         SelectRows(Main.lvLocal, "Short")
         Saved = Path.Combine(Local, "Half.vsg")
-        Edit(Fill(Of frmHeaderEdit)(Sub(f)
-                                        f.cmboSampleRate.SelectedIndex = 1
-                                        f.radioResampleSize.Checked = True
-                                        f.bttnResample.PerformClick()
-                                        f.bttnCancel.PerformClick()
-                                    End Sub), Choose(Saved))
+        Resample(1, False, Saved)
         AssertSaved(Main, Saved, 6250000, 504)
         AssertFollowsTheSignal(Saved, 0.5, 0.5)
         Main.Close()
@@ -100,12 +102,7 @@ Public Class HeaderEditTests
     <Fact>
     Public Sub SmootherTransitionResamplesUpToTheChosenRate()
         Dim Saved As String = Path.Combine(Local, "Faster.vsg")
-        Edit(Fill(Of frmHeaderEdit)(Sub(f)
-                                        f.cmboSampleRate.SelectedIndex = 2
-                                        f.radioResampleSmooth.Checked = True
-                                        f.bttnResample.PerformClick()
-                                        f.bttnCancel.PerformClick()
-                                    End Sub), Choose(Saved))
+        Resample(2, True, Saved)
         AssertSaved(Main, Saved, 12500000, 8016)
         AssertFollowsTheSignal(Saved, 2)
         Main.Close()
